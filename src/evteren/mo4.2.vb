@@ -151,8 +151,8 @@ Namespace evteren
 
 
                             ' ids holds a 1-based question number and ListView indexes start at 0.
-                            ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                            itemColor = ListView1.Items(ids.Text - 1).BackColor
+                            ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                            itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                         End If
 
 

@@ -176,7 +176,7 @@ Partial Public Class mo4
                 ' The reply needs at least 13 "|" fields (indexes 0 to 12), or the indexing
                 ' throws, and nothing here catches it. Fields 1 and 2 go into the statement before
                 ' field 0.
-                st = String.Format(clsDll.GetSqlMo4(50), SqlText(ss(1)), SqlText(ss(2)), SqlText(ss(0)), SqlText(ss(3)), SqlText(ss(4)), SqlText(ss(5)), SqlText(ss(6)), SqlText(ss(7)), SqlText(ss(8)), SqlText(ss(9)), SqlText(ss(10)), SqlText(ss(11)), SqlText(ss(12)), tiid.Text)
+                st = String.Format(clsDll.GetSqlMo4(50), SqlValue(ss(1)), SqlValue(ss(2)), SqlValue(ss(0)), SqlValue(ss(3)), SqlValue(ss(4)), SqlValue(ss(5)), SqlValue(ss(6)), SqlValue(ss(7)), SqlValue(ss(8)), SqlValue(ss(9)), SqlValue(ss(10)), SqlValue(ss(11)), SqlValue(ss(12)), tiid.Text)
                 accData.add(st)
                 daan()
             Else
@@ -204,7 +204,7 @@ Partial Public Class mo4
 
                 Dim ss As String()
                 ss = yuanti1.Split("|"c)
-                st = String.Format(clsDll.GetSqlMo4(50), SqlText(ss(1)), SqlText(ss(2)), SqlText(ss(0)), SqlText(ss(3)), SqlText(ss(4)), SqlText(ss(5)), SqlText(ss(6)), SqlText(ss(7)), SqlText(ss(8)), SqlText(ss(9)), SqlText(ss(10)), SqlText(ss(11)), SqlText(ss(12)), tiid.Text)
+                st = String.Format(clsDll.GetSqlMo4(50), SqlValue(ss(1)), SqlValue(ss(2)), SqlValue(ss(0)), SqlValue(ss(3)), SqlValue(ss(4)), SqlValue(ss(5)), SqlValue(ss(6)), SqlValue(ss(7)), SqlValue(ss(8)), SqlValue(ss(9)), SqlValue(ss(10)), SqlValue(ss(11)), SqlValue(ss(12)), tiid.Text)
                 accData.add(st)
                 daan()
             Else
@@ -217,7 +217,7 @@ Partial Public Class mo4
     ''' Doubles single quotes so text fits inside a quoted literal, e.g. it's becomes it''s. Nothing
     ''' passes through as Nothing.
     ''' </summary>
-    Private Shared Function SqlText(ByVal v As String) As String
+    Private Shared Function SqlValue(ByVal v As String) As String
         If v Is Nothing Then
             Return v
         End If

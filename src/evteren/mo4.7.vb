@@ -66,8 +66,8 @@ Partial Public Class mo4
             If dt.Count = 1 Then
                 If dt(0).Item(7) = 0 Then
                     Label5.Text = Label5.Text + 1
-                    ListView1.Items(ids.Text - 1).BackColor = System.Drawing.Color.Gold
-                    colorchange = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = System.Drawing.Color.Gold
+                    colorchange = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
 
                 Dim c1 As String
@@ -119,8 +119,8 @@ Partial Public Class mo4
             If dt.Count = 1 Then
                 If dt(0).Item(7) = 0 Then
                     Label5.Text = Label5.Text + 1
-                    ListView1.Items(ids.Text - 1).BackColor = System.Drawing.Color.Gold
-                    colorchange = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = System.Drawing.Color.Gold
+                    colorchange = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 c1 = ""
                 For i = 0 To WebBrowser1.Document.GetElementsByTagName("span").Count - 1
@@ -151,9 +151,9 @@ Partial Public Class mo4
         kuai = String.Format(clsDll.GetSqlMo4(58), ids.Text)
         da.add(kuai)
 
-        ListView1.Items(ids.Text - 1).BackColor = System.Drawing.Color.LightCyan
+        ListView1.Items(CInt(ids.Text) - 1).BackColor = System.Drawing.Color.LightCyan
 
-        colorchange = ListView1.Items(ids.Text - 1).BackColor
+        colorchange = ListView1.Items(CInt(ids.Text) - 1).BackColor
         daan()
 
     End Sub

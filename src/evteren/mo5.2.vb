@@ -79,8 +79,8 @@ Partial Public Class mo5
                     Label5.Text += 1
                     ' ids.Text is a 1-based question number. A value outside 1 to Items.Count, or
                     ' non-numeric text, throws here before anything is saved.
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    itemColor = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 ' The answer is written on every accepted click, including a repeat click on a
                 ' question already counted.
@@ -127,8 +127,8 @@ Partial Public Class mo5
                 End If
                 If dv(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    itemColor = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
@@ -172,8 +172,8 @@ Partial Public Class mo5
                 End If
                 If dv(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    itemColor = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
@@ -216,8 +216,8 @@ Partial Public Class mo5
                 End If
                 If dv(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    itemColor = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
@@ -260,8 +260,8 @@ Partial Public Class mo5
                 End If
                 If dv(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    itemColor = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
@@ -304,8 +304,8 @@ Partial Public Class mo5
                 End If
                 If dv(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    itemColor = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)

@@ -41,8 +41,8 @@ Partial Public Class mo5
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
                     ' ids is 1-based and ListView items are 0-based, hence the minus one.
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 ' The update is written after the status check, so the check sees the question's
                 ' earlier state.
@@ -85,8 +85,8 @@ Partial Public Class mo5
 
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
@@ -131,8 +131,8 @@ Partial Public Class mo5
                 End If
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
 
                 ' Runs after the Gold block. For a selection of all zeros, the row ends LightCyan,
@@ -140,8 +140,8 @@ Partial Public Class mo5
                 If t1 = "".PadRight(t1Len, "0"c) Then
                     t2 = "0"
                     Label5.Text -= 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.LightCyan
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
@@ -174,14 +174,14 @@ Partial Public Class mo5
                 End If
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 If t1 = "".PadRight(t1Len, "0"c) Then
                     t2 = "0"
                     Label5.Text -= 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.LightCyan
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
@@ -215,14 +215,14 @@ Partial Public Class mo5
                 End If
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 If t1 = "".PadRight(t1Len, "0"c) Then
                     t2 = "0"
                     Label5.Text -= 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.LightCyan
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
@@ -255,14 +255,14 @@ Partial Public Class mo5
                 End If
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 If t1 = "".PadRight(t1Len, "0"c) Then
                     t2 = "0"
                     Label5.Text -= 1
-                    ListView1.Items(ids.Text - 1).BackColor = Color.LightCyan
-                    colors = ListView1.Items(ids.Text - 1).BackColor
+                    ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
+                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)

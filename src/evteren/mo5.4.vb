@@ -33,14 +33,14 @@ Partial Public Class mo5
                     End If
                     If dsCardList(0)(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                         Label5.Text += 1
-                        ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                        白 = ListView1.Items(ids.Text - 1).BackColor
+                        ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     If sTempp = "".PadRight(sTem, "0") Then
                         results = "0"
                         Label5.Text -= 1
-                        ListView1.Items(ids.Text - 1).BackColor = Color.LightCyan
-                        白 = ListView1.Items(ids.Text - 1).BackColor
+                        ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
+                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     sTime = String.Format(clsDll.GetSqlMo5(8), sTempp, results, ids.Text)
                     db.add(sTime)
@@ -74,15 +74,15 @@ Partial Public Class mo5
                     End If
                     If dsCardList(0)(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                         Label5.Text += 1
-                        ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                        白 = ListView1.Items(ids.Text - 1).BackColor
+                        ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     If sTempp = "".PadRight(sTem, "0") Then
                         results = "0"
 
                         Label5.Text -= 1
-                        ListView1.Items(ids.Text - 1).BackColor = Color.LightCyan
-                        白 = ListView1.Items(ids.Text - 1).BackColor
+                        ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
+                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     sTime = String.Format(clsDll.GetSqlMo5(8), sTempp, results, ids.Text)
                     db.add(sTime)
@@ -109,8 +109,8 @@ Partial Public Class mo5
             End If
             If Label21.Text = 4 Then
                 Label5.Text += 1
-                ListView1.Items(ids.Text - 1).BackColor = Color.Gold
-                白 = ListView1.Items(ids.Text - 1).BackColor
+                ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
+                白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 sTime = String.Format(clsDll.GetSqlMo5(9), TextBox3.Text.Replace(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4658), ""), ids.Text)
                 db.add(sTime)
                 If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.sGOIwrQeP9 = 1 Then
