@@ -177,9 +177,9 @@ Partial Public Class mo2
             Dim sqlX As String = ""
             ' JuanSel = 1 compares TiHao for equality; any other value uses LIKE.
             If MoGJ.JuanSel = 1 Then
-                sqlX = "select * from ShiTi where TiHao='" & strTi.Replace("'", "''")
+                sqlX = "select * from ShiTi where TiHao='" & strTi.Replace("'", "''") & "'"
             Else
-                sqlX = "select * from ShiTi where TiHao like '" & strTi.Replace("'", "''")
+                sqlX = "select * from ShiTi where TiHao like '" & strTi.Replace("'", "''") & "'"
             End If
 
             Dim frm As New frmPrint()

@@ -20,12 +20,12 @@ Namespace evteren
 
         Private Sub ClockTimer_Tick(ByVal b As Object, ByVal c As EventArgs)
 
-            ' Label3 shows only the seconds field of examClock, as two digits.
-            Label3.Text = examClock.ToString("ss")
+            ' Label3 shows examClock as hours, minutes and seconds.
+            Label3.Text = examClock.ToString("HH:mm:ss")
             If ExamConfig.TimeLimitMode = 1 Then
                 ' The clock is stopped before the modal dialog because ShowDialog keeps pumping
                 ' messages, and further ticks would otherwise run this block again.
-                If Label3.Text = "00" Then
+                If Label3.Text = "00:00:00" Then
                     ClockTimer.Stop()
                     SubmitTimer.Start()
                     My.Forms.msg.Label1.Text = "超过考试限定时间，系统将自动提交你的试卷！"
@@ -36,7 +36,7 @@ Namespace evteren
                     ' The flag is set before the submit handler is called, so it is already in
                     ' place while that handler runs.
                     timeUp = 1
-                    SubmitButton_Click(Nothing, Nothing)
+                    save1(Nothing, Nothing)
                     ' Leaving here keeps examClock from being decremented after the stop.
                     Exit Sub
                 End If

@@ -75,21 +75,20 @@ Try
                 End If
 
                 ' The value written is str2, the padded key, together with the grade in datadef.
-                Dim sql = GetUpdateSql(dv, str2, datadef)
+                Dim sql = BuildAnswerSql(dv, str2, datadef)
 
                 adocurr.add(sql)
 
                 ' Tag 1 marks the list item as answered, separately from its colour.
                 ListView1.Items(CInt(ids.Text) - 1).Tag = 1
 
-                showstu(str2)
+                MarkAnswer(str2)
 
                 ' With CheckBox1 checked, showing the answer is left to timerDaan rather than done
                 ' here.
                 If CheckBox1.Checked = True Then
-                    timerDaan.Enabled = True
-                ElseIf System.Windows.Forms.SystemInformation.PowerStatus.
-                    BatteryChargeStatus = System.Windows.Forms.PowerLineStatus.Online Then
+                    NextTimer.Enabled = True
+                ElseIf ExamConfig.InstantFeedback = 1 Then
                     daan()
                 End If
 
@@ -137,18 +136,17 @@ Try
                     currbgcolor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
 
-                Dim sql = GetUpdateSql(dv, str2, datadef)
+                Dim sql = BuildAnswerSql(dv, str2, datadef)
 
                 adocurr.add(sql)
 
                 ListView1.Items(CInt(ids.Text) - 1).Tag = 1
 
-                showstu(str2)
+                MarkAnswer(str2)
 
                 If CheckBox1.Checked = True Then
-                    timerDaan.Enabled = True
-                ElseIf System.Windows.Forms.SystemInformation.PowerStatus.
-                    BatteryChargeStatus = System.Windows.Forms.PowerLineStatus.Online Then
+                    NextTimer.Enabled = True
+                ElseIf ExamConfig.InstantFeedback = 1 Then
                     daan()
                 End If
 
@@ -191,18 +189,17 @@ Try
                     currbgcolor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
 
-                Dim sql = GetUpdateSql(dv, str2, datadef)
+                Dim sql = BuildAnswerSql(dv, str2, datadef)
 
                 adocurr.add(sql)
 
                 ListView1.Items(CInt(ids.Text) - 1).Tag = 1
 
-                showstu(str2)
+                MarkAnswer(str2)
 
                 If CheckBox1.Checked = True Then
-                    timerDaan.Enabled = True
-                ElseIf System.Windows.Forms.SystemInformation.PowerStatus.
-                    BatteryChargeStatus = System.Windows.Forms.PowerLineStatus.Online Then
+                    NextTimer.Enabled = True
+                ElseIf ExamConfig.InstantFeedback = 1 Then
                     daan()
                 End If
 
@@ -255,11 +252,11 @@ Try
                 ' curlen 4, "0000" means nothing is chosen.
                 If dx7 = "".PadRight(curlen, "0") Then a = "0"
 
-                Dim sql = GetUpdateSql(dv, dx7, a)
+                Dim sql = BuildAnswerSql(dv, dx7, a)
 
-                ' The selection and its SQL are kept in dxOne, separated by "Pr7". The answered
+                ' The selection and its SQL are kept in ztype, separated by "|", for AffixBtn. The answered
                 ' count, list colour and Tag are not changed by this handler.
-                dxOne = dx7 & "Pr7" & sql
+                ztype = dx7 & "|" & sql
             End If
         End If
 Catch ex As Exception
@@ -295,9 +292,9 @@ Try
                 If Val(dv(0).Item("zt")) = 1 Then a = "1"
                 If dx7 = "".PadRight(curlen, "0") Then a = "0"
 
-                Dim sql = GetUpdateSql(dv, dx7, a)
+                Dim sql = BuildAnswerSql(dv, dx7, a)
 
-                dxOne = dx7 & "Pr7" & sql
+                ztype = dx7 & "|" & sql
             End If
         End If
 Catch ex As Exception
@@ -334,9 +331,9 @@ Try
                 If dv(0).Item("zt") = 1 Then a = 1
                 If dx7 = "".PadRight(curlen, "0") Then a = 0
 
-                Dim sql = GetUpdateSql(dv, dx7, a)
+                Dim sql = BuildAnswerSql(dv, dx7, a)
 
-                dxOne = dx7 & "Pr7" & sql
+                ztype = dx7 & "|" & sql
             End If
         End If
 Catch ex As Exception
@@ -371,9 +368,9 @@ Try
                 If dv(0).Item("zt") = 1 Then a = 1
                 If dx7 = "".PadRight(curlen, "0") Then a = 0
 
-                Dim sql = GetUpdateSql(dv, dx7, a)
+                Dim sql = BuildAnswerSql(dv, dx7, a)
 
-                dxOne = dx7 & "Pr7" & sql
+                ztype = dx7 & "|" & sql
             End If
         End If
 Catch ex As Exception

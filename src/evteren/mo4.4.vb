@@ -64,7 +64,7 @@ Partial Public Class mo4
                     If sWer = "".PadRight(X, "0"c) Then
                         answerState = 0
                     End If
-                    Dim s As String = updateAll(dataView, sWer, answerState)
+                    Dim s As String = BuildAnswerSql(dataView, sWer, answerState)
                     ztype = sWer & clsDll.u3Str(3350) & s
                 End If
             End If
@@ -111,7 +111,7 @@ Partial Public Class mo4
                     If sWer = "".PadRight(X, "0"c) Then
                         answerState = 0
                     End If
-                    Dim s As String = updateAll(dataView, sWer, answerState)
+                    Dim s As String = BuildAnswerSql(dataView, sWer, answerState)
                     ztype = sWer & clsDll.u3Str(3350) & s
                 End If
             End If
@@ -136,7 +136,7 @@ Partial Public Class mo4
                 If list.Length > 1 Then
                     ztype = list(0)
                     acc.add(list(1))
-                    上传图片(ztype)
+                    MarkAnswer(ztype)
                 End If
 
                 If dic.Item(ids.Text) = 0 Then
@@ -214,7 +214,7 @@ Partial Public Class mo4
 
 
             If CInt(Label5.Text) < CInt(Label6.Text) Then
-                If xh = 0 Then
+                If timeUp = 0 Then
                     msgResult = MsgBoxEx.ShowYesNo(clsDll.u3Str(101010))
                 Else
                     msgResult = 1
@@ -227,7 +227,7 @@ Partial Public Class mo4
                     GroupBox3.Enabled = False
                     GroupBox4.Visible = True
                     shanchurejian()     '删除软件重建的字段
-                    timer_end().Enabled = True
+                    SubmitTimer.Enabled = True
                 End If
             Else
                 kg = True
@@ -236,7 +236,7 @@ Partial Public Class mo4
                 GroupBox3.Enabled = False
                 GroupBox4.Visible = True
                 shanchurejian()     '删除软件重建的字段
-                timer_end().Enabled = True
+                SubmitTimer.Enabled = True
             End If
             dkwjs += 1
             acc.add(clsDll.GetSqlMo4(22))

@@ -13,8 +13,8 @@ Partial Public Class mo4
     Private Sub SubmitAnswers(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' These controls are turned off and the panels swapped before grading starts, so the
         ' controls stay unusable while the loop runs.
-        EhroCf7QoDY.Enabled = False
-        s0joyuo9tHn.Enabled = False
+        SubmitTimer.Enabled = False
+        Button7.Enabled = False
         Panel9.Visible = False
         Panel10.Visible = True
         Dim fh1 As String = ""
@@ -395,8 +395,8 @@ ALW1:
 
         Button1.Enabled = True
         Panel17.Visible = True
-        R0aotb04OKm.Enabled = False
-        QOctAURE45(True)
+        ClockTimer.Enabled = False
+        testjuantongji3(True)
         ' gosRqZp73s is cleared once its statement is queued, so the statement runs only once each
         ' time the flag is set.
         If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.gosRqZp73s = 1 Then

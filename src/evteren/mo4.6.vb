@@ -52,9 +52,9 @@ Partial Public Class mo4
             Button21.BackgroundImage = My.Resources.dui0
             Button22.BackgroundImage = My.Resources.dui0
             Button23.BackgroundImage = My.Resources.dui1
-            ' The tab is re-enabled only when CheckBox1 is ticked.
+            ' The auto-next timer starts only when CheckBox1 is ticked.
             If CheckBox1.Checked Then
-                TabPage1.Enabled = True
+                NextTimer.Enabled = True
             End If
 
         Catch ex As Exception
@@ -161,18 +161,17 @@ Partial Public Class mo4
     Private Sub GengXinTiMu()
         Dim st As String
         st = ""
-        Dim yuanti1 As String
-        yuanti1 = ""
+        yuanti = ""
         Dim dv3 As DataView
         If mojuan.MimaSf = 0 Then
             '没有密码直接更新
-            yuanti1 = mojuan.TiKuFuWu.HuoQuTiMu(mojuan.YongHuMa, CInt(Val(tiid.Text)), 98)
+            yuanti = mojuan.TiKuFuWu.HuoQuTiMu(mojuan.YongHuMa, CInt(Val(tiid.Text)), 98)
             ' A reply without "<tixing" is treated as the server still updating, and nothing is
             ' written.
-            If InStr(yuanti1, "<tixing") Then
+            If InStr(yuanti, "<tixing") Then
 
                 Dim ss As String()
-                ss = yuanti1.Split("|"c)
+                ss = yuanti.Split("|"c)
                 ' The reply needs at least 13 "|" fields (indexes 0 to 12), or the indexing
                 ' throws, and nothing here catches it. Fields 1 and 2 go into the statement before
                 ' field 0.
@@ -199,11 +198,11 @@ Partial Public Class mo4
                 f.dv = dv3
                 f.ShowDialog(Me)
             End If
-            yuanti1 = mojuan.TiKuFuWu.HuoQuTiMu(mojuan.YongHuMa, CInt(Val(tiid.Text)), 98)
-            If InStr(yuanti1, "<tixing") Then
+            yuanti = mojuan.TiKuFuWu.HuoQuTiMu(mojuan.YongHuMa, CInt(Val(tiid.Text)), 98)
+            If InStr(yuanti, "<tixing") Then
 
                 Dim ss As String()
-                ss = yuanti1.Split("|"c)
+                ss = yuanti.Split("|"c)
                 st = String.Format(clsDll.GetSqlMo4(50), SqlValue(ss(1)), SqlValue(ss(2)), SqlValue(ss(0)), SqlValue(ss(3)), SqlValue(ss(4)), SqlValue(ss(5)), SqlValue(ss(6)), SqlValue(ss(7)), SqlValue(ss(8)), SqlValue(ss(9)), SqlValue(ss(10)), SqlValue(ss(11)), SqlValue(ss(12)), tiid.Text)
                 accData.add(st)
                 daan()
@@ -287,7 +286,7 @@ Partial Public Class mo4
         Panel8.Visible = False
     End Sub
     Private Sub DisableTabPage(ByVal b As Object, ByVal c As EventArgs)
-        TabPage1.Enabled = False
+        NextTimer.Enabled = False
         PictureBox11_Click(Nothing, Nothing)
     End Sub
     Private Sub ShowYaoShi(ByVal b As Object, ByVal c As EventArgs)

@@ -83,7 +83,7 @@ Partial Public Class mo4
                     daan()
 
                 Else
-                    xiayiti(Nothing, Nothing)
+                    下一题(Nothing, Nothing)
                 End If
 
 
@@ -138,7 +138,7 @@ Partial Public Class mo4
                     daan()
 
                 Else
-                    xiayiti(Nothing, Nothing)
+                    下一题(Nothing, Nothing)
                 End If
 
 

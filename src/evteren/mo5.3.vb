@@ -2,9 +2,7 @@ Namespace evteren
 Partial Public Class mo5
     Inherits System.Windows.Forms.Form
 
-    Dim chk1 As Integer
     Dim m_db As accDataClass
-    Dim colors As Color
 
     ''' <summary>
     ''' Handles the PictureBox7 choice. It acts only after chk1 is set and only when Label21 holds
@@ -25,7 +23,7 @@ Partial Public Class mo5
                 Dim t1Len As Integer = oDt(0)("answer").ToString.Length
                 Dim t1, t2 As String
                 t1 = ""
-                Dim t3 As String = oDt(0)("answer").SubString(t1Len, "1")
+                Dim t3 As String = oDt(0)("answer").ToString.PadRight(t1Len, "0"c)
                 ' Builds a run of zeros as long as the stored answer. For example, an answer of
                 ' length 4 gives "0000".
                 t1 = "".PadRight(t1Len, "0"c)
@@ -75,7 +73,7 @@ Partial Public Class mo5
                 Dim t1Len As Integer = oDt(0)("answer").ToString.Length
                 Dim t1, t2 As String
                 t1 = ""
-                Dim t3 As String = oDt(0)("answer").SubString(t1Len, "1")
+                Dim t3 As String = oDt(0)("answer").ToString.PadRight(t1Len, "0"c)
                 t1 = "".PadRight(t1Len, "0"c)
                 If t3 = t1 Then
                     t2 = "1"
@@ -111,7 +109,7 @@ Partial Public Class mo5
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
             If oDt.Count = 1 Then
-                If dx1.Text = "1" Then
+                If dx1.Text = "0" Then
                     PictureBox9.ImageLocation = System.AppDomain.CurrentDomain.BaseDirectory & "movie\dui2.jpg"
                     dx1.Text = 1
                 Else
@@ -124,7 +122,7 @@ Partial Public Class mo5
                 ' makes Substring throw.
                 Dim t1 As String = (dx1.Text + dx2.Text + dx3.Text + dx4.Text + dx5.Text + dx6.Text).Substring(0, t1Len)
                 Dim t2 As String
-                If oDt(0)("answer").SubString(t1Len, "1") = t1 Then
+                If oDt(0)("answer").ToString.PadRight(t1Len, "0"c) = t1 Then
                     t2 = "1"
                 Else
                     t2 = "2"
@@ -157,7 +155,7 @@ Partial Public Class mo5
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
             If oDt.Count = 1 Then
-                If dx2.Text = "1" Then
+                If dx2.Text = "0" Then
                     PictureBox10.ImageLocation = System.AppDomain.CurrentDomain.BaseDirectory & "movie\dui2.jpg"
                     dx2.Text = 1
                 Else
@@ -167,7 +165,7 @@ Partial Public Class mo5
                 Dim t1Len As Integer = oDt(0)("answer").ToString.Length
                 Dim t1 As String = (dx1.Text + dx2.Text + dx3.Text + dx4.Text + dx5.Text + dx6.Text).Substring(0, t1Len)
                 Dim t2 As String
-                If oDt(0)("answer").SubString(t1Len, "1") = t1 Then
+                If oDt(0)("answer").ToString.PadRight(t1Len, "0"c) = t1 Then
                     t2 = "1"
                 Else
                     t2 = "2"
@@ -197,7 +195,7 @@ Partial Public Class mo5
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
             If oDt.Count = 1 Then
-                If dx3.Text = "1" Then
+                If dx3.Text = "0" Then
                     PictureBox11.ImageLocation = System.AppDomain.CurrentDomain.BaseDirectory & "movie\dui2.jpg"
                     dx3.Text = 1
                 Else
@@ -208,7 +206,7 @@ Partial Public Class mo5
                 Dim t1Len As Integer = oDt(0)("answer").ToString.Length
                 Dim t1 As String = (dx1.Text + dx2.Text + dx3.Text + dx4.Text + dx5.Text + dx6.Text).Substring(0, t1Len)
                 Dim t2 As String
-                If oDt(0)("answer").SubString(t1Len, "1") = t1 Then
+                If oDt(0)("answer").ToString.PadRight(t1Len, "0"c) = t1 Then
                     t2 = "1"
                 Else
                     t2 = "2"
@@ -238,7 +236,7 @@ Partial Public Class mo5
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
             If oDt.Count = 1 Then
-                If dx4.Text = "1" Then
+                If dx4.Text = "0" Then
                     PictureBox12.ImageLocation = System.AppDomain.CurrentDomain.BaseDirectory & "movie\dui2.jpg"
                     dx4.Text = 1
                 Else
@@ -248,7 +246,7 @@ Partial Public Class mo5
                 Dim t1Len As Integer = oDt(0)("answer").ToString.Length
                 Dim t1 As String = (dx1.Text + dx2.Text + dx3.Text + dx4.Text + dx5.Text + dx6.Text).Substring(0, t1Len)
                 Dim t2 As String
-                If oDt(0)("answer").SubString(t1Len, "1") = t1 Then
+                If oDt(0)("answer").ToString.PadRight(t1Len, "0"c) = t1 Then
                     t2 = "1"
                 Else
                     t2 = "2"

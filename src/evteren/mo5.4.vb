@@ -4,8 +4,6 @@ Partial Public Class mo5
     Inherits System.Windows.Forms.Form
 
     Dim sTime As String
-    Private 白 As Color
-    Dim zcm As Integer
 
 #Region "事件"
 
@@ -191,7 +189,7 @@ Partial Public Class mo5
         If Val(ids.Text) > ListView1.Items.Count - 1 Then
             Exit Sub
         End If
-        ListView1.Items(ids.Text).Selected = True
+        ListView1.Items(CInt(ids.Text)).Selected = True
 
     End Sub
 

@@ -15,11 +15,11 @@ Partial Public Class mo5
         Dim yjyj As String = ""
         Dim yjby As String = ""
 
-        If MarkInfo.TaskId > 0 Then
-            sqlstr = String.Format(clsDll.GetSqlMo5(12), MarkInfo.TaskId)
+        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid > 0 Then
+            sqlstr = String.Format(clsDll.GetSqlMo5(12), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
             db.add(sqlstr)
         End If
-        MarkInfo.MarkTimes = MarkInfo.MarkTimes + 1
+        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk + 1
 
         db.add(clsDll.GetSqlMo5(11))
         Dim dvby As New DataView(db.DsData(clsDll.GetSqlMo5(13)))
@@ -55,7 +55,7 @@ Partial Public Class mo5
         column.DefaultValue = 0
         dvpan.Table.DataSet.Tables(0).Columns.Add(column)
 
-        MarkInfo.MarkState = 1
+        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.lyFJxdpVtH = 1
         Button9.Enabled = False
         CheckBox1.Enabled = False
 
@@ -152,7 +152,7 @@ Partial Public Class mo5
                     ' MultiScoreMode is 1.
                     qk = DSdat(ti)("par_kind")
                     If (DSdat(ti)("par_kind") = 5) Then qk = 4
-                    If (DSdat(ti)("par_kind") = 2 And MarkInfo.MultiScoreMode = 1) Then qk = 6
+                    If (DSdat(ti)("par_kind") = 2 And JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.U9mIrUjiQb = 1) Then qk = 6
 
                     zrs = Grader.panti(DSdat(ti)("par_content"), DSdat(ti)("par_daanstu"), DSdat(ti)("par_total"), qk)
                     DSdat(ti)("df_rights") = zrs
@@ -230,31 +230,31 @@ Partial Public Class mo5
                 ' Each stage of par_tjgczt (0 to 3) has a grace period of 0, 1, 4 or 7 days after
                 ' par_timequestion. When it has passed, the stage advances and the timestamp
                 ' restarts from now. Stages of 4 or more never match.
-                If MarkInfo.AllowOvertime = 1 Then '允许超时阅卷
+                If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.v9xIo0Ndkh = 1 Then '允许超时阅卷
                     If Not DSdat(ti)("par_timequestion").ToString = "" Then
                         Dim cnt As Integer
                         For cnt = 0 To 1
                             gggg = 0
-                            If DSdat(ti)("par_tjgczt") = 0 And DSdat(ti)("par_timequestion") < DateTime.Now.ToString("par_dtfmt") Then
+                            If DSdat(ti)("par_tjgczt") = 0 And DSdat(ti)("par_timequestion") < DateTime.Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
                                 gggg = 1
                                 Exit For
                             End If
-                            If DSdat(ti)("par_tjgczt") = 1 And DSdat(ti)("par_timequestion") < DateTime.Now.AddDays(-1).ToString("par_dtfmt") Then
+                            If DSdat(ti)("par_tjgczt") = 1 And DSdat(ti)("par_timequestion") < DateTime.Now.AddDays(-1).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
                                 gggg = 1
                                 Exit For
                             End If
-                            If DSdat(ti)("par_tjgczt") = 2 And DSdat(ti)("par_timequestion") < DateTime.Now.AddDays(-4).ToString("par_dtfmt") Then
+                            If DSdat(ti)("par_tjgczt") = 2 And DSdat(ti)("par_timequestion") < DateTime.Now.AddDays(-4).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
                                 gggg = 1
                                 Exit For
                             End If
-                            If DSdat(ti)("par_tjgczt") = 3 And DSdat(ti)("par_timequestion") < DateTime.Now.AddDays(-7).ToString("par_dtfmt") Then
+                            If DSdat(ti)("par_tjgczt") = 3 And DSdat(ti)("par_timequestion") < DateTime.Now.AddDays(-7).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
                                 gggg = 1
                                 Exit For
                             End If
                         Next
                         If gggg Then
                             DSdat(ti)("par_tjgczt") = DSdat(ti)("par_tjgczt") + 1
-                            DSdat(ti)("par_timequestion") = Now.ToString("par_dtfmt")
+                            DSdat(ti)("par_timequestion") = Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740))
 
                             If Not DSdat(ti)("par_answer3").ToString = "" And DSdat(ti)("par_answer3") <> 0 Then
                                 yjyj20 = yjyj20 + ("," & DSdat(ti)("par_answer3"))
@@ -277,7 +277,7 @@ Partial Public Class mo5
             db.add(sqlstr)
         End If
         If yjyj20 <> "" Then
-            sqlstr = String.Format(clsDll.GetSqlMo5(18), DateTime.Now.ToString("par_dtfmt"), yjyj20.Substring(1, yjyj20.Length - 1))
+            sqlstr = String.Format(clsDll.GetSqlMo5(18), DateTime.Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)), yjyj20.Substring(1, yjyj20.Length - 1))
             db.add(sqlstr)
         End If
 
@@ -291,8 +291,8 @@ Partial Public Class mo5
 
         End If
 
-        If (MarkInfo.TaskId > 0) Then
-            sqlstr = String.Format(clsDll.GetSqlMo5(19), fen, MarkInfo.TaskId)
+        If (JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid > 0) Then
+            sqlstr = String.Format(clsDll.GetSqlMo5(19), fen, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
             db.add(sqlstr)
         End If
         pf4.Text = db.delZero(fen3) & "题"
@@ -302,15 +302,15 @@ Partial Public Class mo5
             Label25.Text = "已阅卷" & Convert.ToInt32(fen3 / yjzf * 100) & "%"
         End If
         If yjzf > 0 Then
-            If Not MarkInfo.UserCode = "" And MarkInfo.DispatchMode = 1 And Not MarkInfo.TaskId = 0 Then
+            If Not JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.e3bJ2k4x43 = "" And JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.jDaJnGqbpW = 1 And Not JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid = 0 Then
                 ' The result is reported only with a user code, DispatchMode 1 and a non-zero
                 ' task.
-                login.ksfs(yjzf, fen3, Label3.Text, MarkInfo.UserCode, MarkInfo.TaskId, MarkInfo.GroupId)
+                login.ksfs(yjzf, fen3, Label3.Text, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.e3bJ2k4x43, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bFmJTh8Tx5)
             End If
         End If
 
-        If MarkInfo.ScoreText <> "" Then
-            pf6.Text = MarkInfo.ScoreText + "分"
+        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bQDIVg6LuT <> "" Then
+            pf6.Text = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bQDIVg6LuT + "分"
         Else
             pf6.Text = "未阅卷"
         End If
@@ -330,7 +330,7 @@ Partial Public Class mo5
                 ListView2.Items(tts2).SubItems.Add(dvby(i)("df_rights"))
                 ListView2.Items(tts2).SubItems.Add(CInt(dvby(i)("df_rights") / dvby(i)("par_score") * 100) & "%")
                 tts2 = tts2 + 1
-                dvyj.RowFilter = "min_score" & dvby(i)("par_sid")
+                dvyj.RowFilter = "min_score=" & dvby(i)("par_sid")
                 For t = 0 To dvyj.Count - 1
                     If dvyj(t)("par_score") > 0 Then
                         If t = dvyj.Count - 1 Then
@@ -343,7 +343,7 @@ Partial Public Class mo5
                         ListView2.Items(tts2).SubItems.Add(CInt(dvyj(t)("df_rights") / dvyj(t)("par_score") * 100) & "%")
                         tts2 = tts2 + 1
 
-                        dvpan.RowFilter = "par_out" & dvyj(t)("par_sid")
+                        dvpan.RowFilter = "par_out=" & dvyj(t)("par_sid")
                         For d = 0 To dvpan.Count - 1
                             If dvpan(d)("par_score") > 0 Then
                                 ' The third-level prefix continues the "│" line unless its parent
@@ -376,16 +376,16 @@ Partial Public Class mo5
         Button1.Enabled = True
         Panel17.Visible = True
         ' ResetFlag fires once and is cleared after its statement runs.
-        If MarkInfo.ResetFlag = 1 Then
-            sqlstr = String.Format(clsDll.GetSqlMo5(20), MarkInfo.TaskId)
+        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.gosRqZp73s = 1 Then
+            sqlstr = String.Format(clsDll.GetSqlMo5(20), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
             db.add(sqlstr)
-            MarkInfo.ResetFlag = 0
+            JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.gosRqZp73s = 0
         End If
 
         ' Dispose comes last because the statements above still use the form's state.
         If autoNext = 1 Then
             db.add(clsDll.GetSqlMo5(21))
-            sqlstr = String.Format(clsDll.GetSqlMo5(22), MarkInfo.NextId)
+            sqlstr = String.Format(clsDll.GetSqlMo5(22), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.yFdIKElMx0)
             db.add(sqlstr)
             Dim udi As New no2
             udi.Show()

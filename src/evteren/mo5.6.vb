@@ -4,7 +4,6 @@ Partial Public Class mo5
     Inherits System.Windows.Forms.Form
 
     Dim acc0 As accDataClass
-    Dim tsOtherRowColor As Color
     Dim mk1 As MK
     Dim pageurl As String
     Dim quanping As Integer
@@ -137,8 +136,9 @@ Partial Public Class mo5
             NowRows.RowFilter = "zhuangtai=0"
             If NowRows.Count > 0 Then
                 NowRows.Item(0)("zhuangtai") = 1
-                acc0.add(clsDll.GetSqlMo4(52))
-                acc0.add(clsDll.GetSqlMo4(53))
+                ' mo5's own statements: its rows (zhuangtai, curid) are not mo4's order rows (shunxu, sort).
+                acc0.add(clsDll.GetSqlMo5(52))
+                acc0.add(clsDll.GetSqlMo5(53))
             End If
         Catch y as Exception
                
@@ -157,14 +157,14 @@ Partial Public Class mo5
 
     Private Sub Label13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         FastBrowser5().Enabled=False
-        ShowNextQuestion(Nothing,Nothing)
+        Button7_Click(Nothing, Nothing)
     End Sub
 
     Private Sub LinkLabel3_LinkClicked(ByVal sender As Object, ByVal e As System.EventArgs) 
         Dim qt As String = ""
-        qt += mk1.zhengzechaxun("<STEM>([\s\s]+?)</STEM>",xmlstr)
-        qt += mk1.zhengzechaxun("<DA>([\s\s]+?)</DA>",xmlstr)
-        qt += mk1.zhengzechaxun("<JX>([\s\s]+?)</JX>",xmlstr)        
+        qt += mk1.zhengzechaxun("<STEM>([\s\S]+?)</STEM>",xmlstr)
+        qt += mk1.zhengzechaxun("<DA>([\s\S]+?)</DA>",xmlstr)
+        qt += mk1.zhengzechaxun("<JX>([\s\S]+?)</JX>",xmlstr)        
         msg2.WebBrowser3.DocumentText = "<html><link href=""daan_yanshi_wenzi.css"" type=""text/css"" rel=""stylesheet""><script src=""ShiTi.js"" type=""text/javascript""></script><body>"& System.AppDomain.CurrentDomain.BaseDirectory & "copy\" & qt & "</body></html>"
         msg2.Show()
     End Sub
@@ -279,7 +279,7 @@ Partial Public Class mo5
                 If tsDWEnd = 1 Then
                     daan()
                 Else
-                    ShowNextQuestion(Nothing, Nothing)
+                    Button7_Click(Nothing, Nothing)
                 End If
             End If    
         End If

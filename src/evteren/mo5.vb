@@ -46,6 +46,9 @@ Partial Public Class mo5
 
     Public Sub New()
         InitializeComponent()
+        ' The fragments' data classes and marking helper are the form's one instance of each.
+        db = jq352YVUOi : m_db = jq352YVUOi : acc0 = jq352YVUOi
+        mk1 = NpY5kfYQIH
     End Sub
 
 End Class

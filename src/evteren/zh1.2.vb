@@ -9,7 +9,7 @@ Namespace evteren
 Partial Public Class zh1
     Inherits System.Windows.Forms.Form
 
-    Dim jfktli As accDataClass
+    Dim jfktli As accDataClass = New accDataClass
     Dim 路径 As String '如d:\me\zw3\词汇\
     Dim tm As DataView
     Dim tbeeptitle As Threading.Thread
@@ -47,17 +47,17 @@ Partial Public Class zh1
             ' a matching kind with no "|" throws and ends in the Catch.
             Dim MDT As String() = ListView1.SelectedItems(0).SubItems(1).Text.Split("|")
             If MDT(0) = "根据章节" Then
-                s = " And 属于章节='" & SqlText(MDT(1))
+                s = " And 属于章节='" & SqlText(MDT(1)) & "'"
             ElseIf MDT(0) = "根据真题" Then
-                s = " And 按年份='" & SqlText(MDT(1))
+                s = " And 按年份='" & SqlText(MDT(1)) & "'"
             ElseIf MDT(0) = "根据难度" Then
-                s = " And 按难度='" & SqlText(MDT(1))
+                s = " And 按难度='" & SqlText(MDT(1)) & "'"
             ElseIf MDT(0) = "根据类型" Then
-                s = " And 按分类='" & SqlText(MDT(1))
+                s = " And 按分类='" & SqlText(MDT(1)) & "'"
             ElseIf MDT(0) = "根据最新" Then
-                s = " And 属于章节='" & SqlText(MDT(1))
+                s = " And 属于章节='" & SqlText(MDT(1)) & "'"
             ElseIf MDT(0) = "根据知识点" Then
-                s = " And 按年份='" & SqlText(MDT(1))
+                s = " And 按年份='" & SqlText(MDT(1)) & "'"
             End If
             ' With xs at 0, only rows without a 知识点 value are kept.
             If ComData.xs = 0 Then
@@ -75,7 +75,7 @@ Partial Public Class zh1
                 ' matches, tm(0) throws and the Catch reports it. The filter stays set on tm
                 ' afterwards.
                 tm.RowFilter = "名称='" & SqlText(l99.Text.Replace(Chr(10), "")) & "'"
-                s = s & " And 属于ID='" & SqlText(tm(0).Item("ID").ToString)
+                s = s & " And 属于ID='" & SqlText(tm(0).Item("ID").ToString) & "'"
             End If
             '------------
             sql = String.Format(clsDll.GetSqlZh1(10), 路径 & s)
@@ -148,19 +148,19 @@ Partial Public Class zh1
                     If ListView1.SelectedItems(0).SubItems(1).Text <> "" Then
                         Dim MDT As String() = ListView1.SelectedItems(0).SubItems(1).Text.Split("|")
                         If MDT(0) = "根据章节" Then
-                            names = " And 属于章节='" & SqlText(MDT(1))
+                            names = " And 属于章节='" & SqlText(MDT(1)) & "'"
                         End If
                         If MDT(0) = "根据真题" Then
-                            names = " And 按年份='" & SqlText(MDT(1))
+                            names = " And 按年份='" & SqlText(MDT(1)) & "'"
                         End If
                         If MDT(0) = "根据难度" Then
-                            names = " And 按难度='" & SqlText(MDT(1))
+                            names = " And 按难度='" & SqlText(MDT(1)) & "'"
                         End If
                         ' Kinds other than the three above leave names empty, so only 路径 restricts
                         ' the delete.
                         sql = String.Format(clsDll.GetSqlZh1(14), names & 路径)
                         jfktli.add(sql)
-                        sx()
+                        sx0()
                     End If
                 Else
                     MsgBoxEx.ShowInfo("请先选择要清空的章节。")
@@ -208,13 +208,13 @@ Partial Public Class zh1
                 Dim s As String = ""
                 Dim MDT As String() = ListView1.SelectedItems(0).SubItems(1).Text.Split("|")
                 If MDT(0) = "根据章节" Then
-                    s = " And 属于章节='" & SqlText(MDT(1))
+                    s = " And 属于章节='" & SqlText(MDT(1)) & "'"
                 End If
                 If MDT(0) = "根据真题" Then
-                    s = " And 按年份='" & SqlText(MDT(1))
+                    s = " And 按年份='" & SqlText(MDT(1)) & "'"
                 End If
                 If MDT(0) = "根据难度" Then
-                    s = " And 按难度='" & SqlText(MDT(1))
+                    s = " And 按难度='" & SqlText(MDT(1)) & "'"
                 End If
                 If ComData.xs = 0 Then
                     s = s & " And (知识点 Is Null Or 知识点='')"
@@ -339,13 +339,13 @@ Partial Public Class zh1
                 Dim s As String = ""
                 Dim MDT As String() = ListView1.SelectedItems(0).SubItems(1).Text.Split("|")
                 If MDT(0) = "根据章节" Then
-                    s = " And 属于章节='" & SqlText(MDT(1))
+                    s = " And 属于章节='" & SqlText(MDT(1)) & "'"
                 End If
                 If MDT(0) = "根据真题" Then
-                    s = " And 按年份='" & SqlText(MDT(1))
+                    s = " And 按年份='" & SqlText(MDT(1)) & "'"
                 End If
                 If MDT(0) = "根据难度" Then
-                    s = " And 按难度='" & SqlText(MDT(1))
+                    s = " And 按难度='" & SqlText(MDT(1)) & "'"
                 End If
                 If ComData.xs = 0 Then
                     s = s & " And (知识点 Is Null Or 知识点='')"

@@ -5,7 +5,7 @@ Namespace evteren
 Partial Public Class zh1
     Inherits System.Windows.Forms.Form
 
-    Private accData As accDataClass
+    Private accData As accDataClass = New accDataClass
     Private DBDataView As DataView
     Private KaoWhere As String
     Private SQl_m As DataView

@@ -1,0 +1,53 @@
+Namespace evteren.ds
+    ''' <summary>The session's shared values used by the main window (its notices, paper list and tips).</summary>
+    Public Module PRDBZKD
+        Public alertReplay As Integer
+        Public bgwpp As String = JuFL26HThUKlhvhUqg.ShareApi.PzService.Url
+        Public cpacommend As Integer
+        Public CSJB As Integer
+        Public dvKaoshi As DataView
+        Public FJRTZ As String = ""
+        Public gradeId As Integer
+        Public hc As String = ""
+        Public ks_alert As String = ""
+        Public lastMsg As String = ""
+        Public lessonId As Integer
+        Public ls As Integer
+        Public MuksiFlag As Integer
+        Public nameid As String = ""
+        Public needList As Boolean
+        Public pendingCount As Integer
+        Public schoolId As Integer
+        Public sdcejunfen As Integer
+        Public testbenfenKZ As Integer
+        Public tipsShown As Integer
+        Public typeList As String = ""
+        Public userId As Integer
+
+        Public ReadOnly Property webService As evteren.pz.pz
+            Get
+                Return JuFL26HThUKlhvhUqg.ShareApi.PzService
+            End Get
+        End Property
+
+        Public ReadOnly Property webService2 As evteren.emf.emf
+            Get
+                Return JuFL26HThUKlhvhUqg.ShareApi.EmfService
+            End Get
+        End Property
+
+        Public ReadOnly Property htmlLoader As frmMain
+            Get
+                Return JuFL26HThUKlhvhUqg.ShareApi.MainForm
+            End Get
+        End Property
+
+        Public Sub OpenUrl(ByVal url As String)
+            JuFL26HThUKlhvhUqg.ShareApi.OpenLink(url)
+        End Sub
+
+        Public Function lixid(ByVal section As String, ByVal key As String) As String
+            Return JuFL26HThUKlhvhUqg.ShareApi.ReadIni(section, key)
+        End Function
+    End Module
+End Namespace

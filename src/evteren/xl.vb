@@ -1,0 +1,11 @@
+Namespace evteren
+    ''' <summary>A window its callers only open (DESIGN section 6): a plain form.</summary>
+    Public Class xl
+        Inherits Form
+
+        Public Sub New()
+            Text = "xl"
+            StartPosition = FormStartPosition.CenterScreen
+        End Sub
+    End Class
+End Namespace
