@@ -12,8 +12,6 @@ Public Class CatalogueTests
         Ui.Seen.Clear()
         Ui.Answer = DialogResult.Yes
         IO.File.Delete(ServiceStandIn.DataFile)
-        ' A fresh database from the schema (the runner's folder is the program's base directory here).
-        IO.File.Copy(IO.Path.GetDirectoryName(GetType(accDataClass).Assembly.Location) & "/schema.sql", AppDomain.CurrentDomain.BaseDirectory & "schema.sql", True)
         IO.File.Delete(accDataClass.DbFile)
         MoGJ.UserId = 42 : MoGJ.UserName = "alice"
         MoGJ.TiDown = 0 : MoGJ.JuanSel = 0 : MoGJ.DownState = 0 : MoGJ.MsgState = 1
@@ -58,8 +56,7 @@ Public Class CatalogueTests
         data.Tables("ShiJuan").Rows.Add("42", "8", 0, 0, "Paper B┆P8┆2025")
         data.Tables("ShiJuan").Rows.Add("9", "9", 0, 0, "Bob's┆P9┆2025")
         data.Tables("TiMu").Rows.Add("701", "<tixing 701") : data.Tables("TiMu").Rows.Add("702", "<tixing 702")
-        Dim links As DataTable = data.Tables.Add("JuanTi")
-        links.Columns.Add("juanId") : links.Columns.Add("tiId")
+        Dim links As DataTable = data.Tables("JuanTi")
         links.Rows.Add("P7", "701") : links.Rows.Add("P7", "702") : links.Rows.Add("P8", "801")
         data.WriteXml(ServiceStandIn.DataFile)
     End Sub

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Reflection
 Imports HorizontalDragScrollClass
 Imports JuFL26HThUKlhvhUqg
@@ -129,6 +128,10 @@ Public Class ControlsTests
         Assert.Equal("y = z", ShareApi.ReadIni("controlstests", "OTHER"))
         Assert.Equal("", ShareApi.ReadIni("ControlsTests", "missing"))
         Assert.Equal("", ShareApi.ReadIni("NoSuchSection", "note"))
+        ' A key of another section is another value; a value is read back to at most 511 bytes.
+        ShareApi.WriteIni("ControlsTests2", "note", New String("x"c, 600))
+        Assert.Equal("line one" & vbCrLf & "第二行", ShareApi.ReadIni("ControlsTests", "note"))
+        Assert.Equal(511, ShareApi.ReadIni("ControlsTests2", "note").Length)
         Dim text As String = IO.File.ReadAllText(file)
         Assert.Contains("note=line one" & Chr(1) & "第二行", text)
         Assert.Equal(1, System.Text.RegularExpressions.Regex.Matches(text, "(?m)^other=").Count)
@@ -157,14 +160,17 @@ Public Class ControlsTests
         End Try
         ' No xdg-open, no registered browser (a warning), no iexplore.exe: the clipboard and its message.
         Assert.Equal(2, Ui.Seen.Count)
-        Assert.StartsWith("无法找到浏览器程序，请手动打开[http://localhost/paper?id=1]", Ui.Seen(1))
+        Assert.Equal("无法找到浏览器程序，请手动打开[http://localhost/paper?id=1],链接已经复制到剪贴板", Ui.Seen(1))
+        Assert.Equal("http://localhost/paper?id=1", Ui.Run(Function() Clipboard.GetText()))
         Assert.Equal("", Ui.Run(Function() ShareApi.GetDefaultWebBrowser()))
     End Sub
 
     <Fact>
     Public Sub PingHostAnswersOneForLocalhostAndZeroForAnUnknownName()
-        Assert.Equal(1, ShareApi.PingHost("127.0.0.1"))
-        Assert.Equal(0, ShareApi.PingHost("no-such-host.invalid"))
+        Ui.Seen.Clear()
+        Assert.Equal(1, Ui.Run(Function() ShareApi.PingHost("127.0.0.1")))
+        Assert.Equal(0, Ui.Run(Function() ShareApi.PingHost("no-such-host.invalid")))
+        Assert.Empty(Ui.Seen)
     End Sub
 
     <Fact>
@@ -249,11 +255,12 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
-    Public Sub DraggingMo2sTopMenuDoesNotThrow()
+    Public Sub DraggingMo2sTopMenuAndZh1sGripDoesNotThrow()
         Ui.Run(Sub()
-                   Using f As New mo2()
+                   Using f As New mo2(), z As New zh1()
                        f.Show()
                        Raise(f.TopMenu, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                       Raise(z.DragForm, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                        Assert.True(f.Visible)
                    End Using
                End Sub)

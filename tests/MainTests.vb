@@ -138,7 +138,7 @@ Public Class MainTests
             End Try
             Dim app As New Global.My.MyApplication
             For i As Integer = 1 To 2
-                Ui.Run(Sub() CallPrivate(app, "OnUnhandledException", New ApplicationServices.UnhandledExceptionEventArgs(True, ex)))
+                Ui.Run(Sub() CallPrivate(app, "OnUnhandledException", New ApplicationServices.UnhandledExceptionEventArgs(False, ex)))
             Next
             Assert.Equal({"CrashReport", "CrashReport"}, Ui.Seen)
             Dim log As String = IO.File.ReadAllText(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(790))
@@ -281,6 +281,14 @@ Public Class MainTests
         err = Assert.ThrowsAny(Of Exception)(Sub() Ui.Run(Sub() main.btnDuihuan.PerformClick()))
         Assert.Equal(SqlError(clsDll.GetSqlMain(13)), err.Message)
         Assert.Empty(Ui.OpenForms(Of Xin)())
+        ' 设置 opens its page (a hidden lookup) through OpenLink; with no browser here, the link is handed to the user.
+        Ui.Seen.Clear()
+        Ui.Run(Sub() main.设置.PerformClick())
+        Assert.Contains(Ui.Seen, Function(s) s.Contains("[" & clsDll.GetSqlMain(24) & "]"))
+        ' cmd_ll looks up its program under a hidden registry key, which does not exist.
+        Ui.Seen.Clear()
+        Ui.Run(Sub() main.cmd_ll.PerformClick())
+        Assert.StartsWith("Object reference not set", Ui.Seen.Single())
     End Sub
 
     <Fact>

@@ -31,6 +31,7 @@ Public Class Mo4Tests
         Ui.Run(Sub() If Not f.IsDisposed Then f.Dispose())
         ExamConfig.TimeLimitMode = 0
         ExamConfig.InstantFeedback = 0
+        mojuan.KaoShiZhuangTai = 0
         Ui.Answer = DialogResult.Yes
     End Sub
 
@@ -190,6 +191,8 @@ Public Class Mo4Tests
         Assert.ThrowsAny(Of Exception)(Sub() Click(f.Button12))
         Assert.Equal("1", f.Label5.Text)
         Assert.Equal(Color.Gold, f.ListView1.Items(0).BackColor)
+        Assert.Contains(Hidden, Assert.ThrowsAny(Of Exception)(Sub() Click(f.Button2)).Message)
+        Assert.Contains(Hidden, Assert.ThrowsAny(Of Exception)(Sub() Link(f.LinkLabel5)).InnerException.InnerException.Message)
     End Sub
 
     <Fact>
@@ -214,10 +217,10 @@ Public Class Mo4Tests
         Assert.Equal(GraphicsUnit.Pixel, f.Label9.Font.Unit)
         Ui.Run(Sub()
                    f.TrackBar1.Value = 6
-                   f.ComboBox1.SelectedIndex = 0
+                   f.ComboBox1.SelectedIndex = If(f.ComboBox1.SelectedIndex = 1, 0, 1)
                End Sub)
         Assert.Equal(12.0F, f.Label9.Font.Size)
-        Assert.Equal(CStr(f.ComboBox1.Items(0)), f.Label9.Font.FontFamily.Name)
+        Assert.Equal(f.ComboBox1.Text, f.Label9.Font.FontFamily.Name)
         Ui.Answer = DialogResult.OK
         Ui.Run(Sub() f.ColorDialog1.Color = Color.Red)
         Click(f.Button16)
@@ -271,11 +274,12 @@ Public Class Mo4Tests
 
     <Fact>
     Public Sub OriginalAnswerAndCustomerService_OpenIe()
+        Dim before As Integer = Ui.OpenForms(Of ie)().Count
         Link(f.LinkLabel4)
-        Assert.Empty(Ui.OpenForms(Of ie)())
+        Assert.Equal(before, Ui.OpenForms(Of ie)().Count)
         Link(f.LinkLabel1)
-        Dim w = Ui.OpenForms(Of ie)()
-        Assert.Equal("原始答案", w(0).Text)
+        Dim w = Ui.OpenForms(Of ie)().Where(Function(x) x.Text = "原始答案").ToList()
+        Assert.Single(w)
         GongYong.zhucekefu = "k1"
         Try
             Link(f.LinkLabel4)

@@ -5,11 +5,7 @@ Namespace evteren.pz
     Partial Public Class pz
         ''' <summary>The paper's questions (tiId, record); a question the server has no record of is left out.</summary>
         Public Function ShiJuanTiMu(ByVal juanId As String) As DataTable
-            Dim ds As New DataSet("services")
-            Dim links As DataTable = ds.Tables.Add("JuanTi")
-            links.Columns.Add("juanId")
-            links.Columns.Add("tiId")
-            If IO.File.Exists(DataFile) Then ds.ReadXml(DataFile, XmlReadMode.IgnoreSchema)
+            Dim links As DataTable = Load().Tables("JuanTi")
             Dim t As New DataTable("TiMu")
             t.Columns.Add("tiId")
             t.Columns.Add("record")

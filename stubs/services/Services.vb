@@ -18,6 +18,7 @@ Namespace evteren
             ds.Tables.Add(NewTable("HuiFu", "trueName", "chuangci"))
             ds.Tables.Add(NewTable("ShiJuan", "userId", "id", "lessonId", "gradeId", "record"))
             ds.Tables.Add(NewTable("TiMu", "tiId", "record"))
+            ds.Tables.Add(NewTable("JuanTi", "juanId", "tiId"))
             If IO.File.Exists(DataFile) Then ds.ReadXml(DataFile, XmlReadMode.IgnoreSchema)
             Return ds
         End Function

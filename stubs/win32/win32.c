@@ -12,7 +12,7 @@
 #include <sys/wait.h>
 
 typedef int BOOL;
-static int last_error = 0;
+static __thread int last_error = 0; /* per thread, as in Windows */
 
 /* kernel32: the error of the last call into this library that set one. */
 int GetLastError(void) { return last_error; }
