@@ -23,13 +23,10 @@ Namespace evteren
         Public AllUseTime As String = ""
 
         ''' <summary>"Show the answer at once": the one setting, ExamConfig.InstantFeedback.</summary>
-        Public Property suijikaoshi As Integer
+        Public ReadOnly Property suijikaoshi As Integer
             Get
                 Return ExamConfig.InstantFeedback
             End Get
-            Set(ByVal value As Integer)
-                ExamConfig.InstantFeedback = value
-            End Set
         End Property
 
         ''' <summary>The name shown for a customer-service code.</summary>

@@ -14,5 +14,17 @@ Namespace evteren
         Public Sub ShowTipText(ByVal text As String)
             txtTip.Text = text
         End Sub
+
+        ''' <summary>
+        ''' The tip is shown from a background worker; the window opens on the main window's thread,
+        ''' where Mono's windowing and drawing run (two threads drawing at once crash it).
+        ''' </summary>
+        Public Shadows Function ShowDialog() As DialogResult
+            Dim owner As Form = JuFL26HThUKlhvhUqg.ShareApi.MainForm
+            If owner IsNot Nothing AndAlso owner.InvokeRequired Then
+                Return CType(owner.Invoke(New Func(Of DialogResult)(AddressOf MyBase.ShowDialog)), DialogResult)
+            End If
+            Return MyBase.ShowDialog()
+        End Function
     End Class
 End Namespace

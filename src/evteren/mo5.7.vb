@@ -108,31 +108,22 @@ Partial Public Class mo5
     End Property
 
     ''' <summary>"Show the answer at once", one setting under the names the fragments give it.</summary>
-    Private Property 显示答案 As Integer
+    Private ReadOnly Property 显示答案 As Integer
         Get
             Return ExamConfig.InstantFeedback
         End Get
-        Set(ByVal value As Integer)
-            ExamConfig.InstantFeedback = value
-        End Set
     End Property
 
-    Private Property g_Is_KS As Integer
+    Private ReadOnly Property g_Is_KS As Integer
         Get
             Return ExamConfig.InstantFeedback
         End Get
-        Set(ByVal value As Integer)
-            ExamConfig.InstantFeedback = value
-        End Set
     End Property
 
-    Private Property tsDWEnd As Integer
+    Private ReadOnly Property tsDWEnd As Integer
         Get
             Return ExamConfig.InstantFeedback
         End Get
-        Set(ByVal value As Integer)
-            ExamConfig.InstantFeedback = value
-        End Set
     End Property
 
     ''' <summary>The "answers allowed" flag, examStarted, under the names mo5.3 and mo5.4 give it.</summary>
