@@ -29,26 +29,6 @@ Public Class CatalogueTests
         IO.File.Delete(ServiceStandIn.DataFile)
     End Sub
 
-    ''' <summary>Raises a control's event as the window system does (OnClick, OnMouseDown ...).</summary>
-    Private Shared Sub Raise(ByVal target As Object, ByVal onName As String, ByVal e As EventArgs)
-        Dim t As Type = target.GetType()
-        Dim m As MethodInfo = Nothing
-        While m Is Nothing
-            m = t.GetMethod(onName, Flags Or BindingFlags.DeclaredOnly, Nothing, {e.GetType()}, Nothing)
-            t = t.BaseType
-        End While
-        Ui.Run(Sub() m.Invoke(target, {e}))
-    End Sub
-
-    Private Shared Function SqlError(ByVal sql As String) As String
-        Try
-            Call New accDataClass().DsData(sql)
-        Catch ex As Exception
-            Return ex.Message
-        End Try
-        Return Nothing
-    End Function
-
     ''' <summary>The platform's papers for user 42 ("┆" records: x(1) is the paper id), and the questions of P7.</summary>
     Private Shared Sub PutPapers()
         Dim data As DataSet = ServiceStandIn.Load()

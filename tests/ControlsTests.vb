@@ -8,11 +8,6 @@ Imports JuFL26HThUKlhvhUqg
 ''' </summary>
 Public Class ControlsTests
 
-    ''' <summary>Raises a control's event the way the window system would (OnMouseDown, OnMouseWheel ...).</summary>
-    Private Shared Sub Raise(ByVal c As Control, ByVal onEvent As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e})
-    End Sub
-
     Private Shared Function PictureFile(ByVal w As Integer, ByVal h As Integer) As String
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "imgview_" & w & "x" & h & ".png")
         Using b As New Bitmap(w, h)

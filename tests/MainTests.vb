@@ -88,15 +88,6 @@ Public Class MainTests
         data.WriteXml(ServiceStandIn.DataFile)
     End Sub
 
-    Private Shared Function SqlError(ByVal sql As String) As String
-        Try
-            Call New accDataClass().DsData(sql)
-        Catch ex As Exception
-            Return ex.Message
-        End Try
-        Return Nothing
-    End Function
-
     <Fact>
     Public Sub Start_EmptyNameIsRefused_SigningInOpensMain_ClosingMainEndsTheProgram()
         Dim lg As login = Ui.Run(Function()

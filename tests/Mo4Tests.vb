@@ -35,10 +35,6 @@ Public Class Mo4Tests
         Ui.Answer = DialogResult.Yes
     End Sub
 
-    Private Sub Raise(ByVal c As Object, ByVal name As String, ByVal e As EventArgs)
-        Ui.Run(Sub() c.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e}))
-    End Sub
-
     Private Sub Link(ByVal l As LinkLabel)
         Raise(l, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(New LinkLabel.Link()))
     End Sub

@@ -37,12 +37,6 @@ Public Class Mo5Tests
         Ui.Answer = DialogResult.Yes
     End Sub
 
-    ''' <summary>Raises a control's event the way the window system would (OnClick, OnLinkClicked ...).</summary>
-    Private Shared Sub Raise(ByVal c As Object, ByVal onEvent As String, ByVal e As EventArgs)
-        Dim m = c.GetType().GetMethods(BindingFlags.NonPublic Or BindingFlags.Instance).First(Function(x) x.Name = onEvent AndAlso x.GetParameters().Length = 1)
-        m.Invoke(c, New Object() {e})
-    End Sub
-
     Private Shared Sub ClickLink(ByVal l As LinkLabel)
         Raise(l, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(l.Links(0)))
     End Sub

@@ -72,4 +72,20 @@ Public Module Ui
     Public Function OpenForms(Of T As Form)() As List(Of T)
         Return Run(Function() Application.OpenForms.OfType(Of T)().ToList())
     End Function
+
+    ''' <summary>Raises a control's event as the window system does (OnClick, OnMouseDown ...), on the UI thread.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal onName As String, ByVal e As EventArgs)
+        Dim m = target.GetType().GetMethods(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).First(Function(x) x.Name = onName AndAlso x.GetParameters().Length = 1)
+        Run(Sub() m.Invoke(target, {e}))
+    End Sub
+
+    ''' <summary>The error the data class gives for a statement (what a job's warning shows).</summary>
+    Public Function SqlError(ByVal sql As String) As String
+        Try
+            Call New accDataClass().DsData(sql)
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+        Return Nothing
+    End Function
 End Module
