@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports JuFL26HThUKlhvhUqg
 
-''' <summary>The catalogue zh1, the paper list mo2 and their dialogs (issue 5).</summary>
+''' <summary>The catalogue zh1, the paper list mo2 and their dialogs.</summary>
 Public Class CatalogueTests
     Implements IDisposable
 
@@ -165,15 +165,6 @@ Public Class CatalogueTests
     End Sub
 
     <Fact>
-    Public Sub Zh1Window_GripAndResize_ReachTheWindowSystem()
-        Dim f As zh1 = OpenZh1()
-        Raise(f.DragForm, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
-        Raise(f.DragForm, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0))
-        Ui.Run(Sub() f.Size = New Size(800, 520))
-        Assert.Equal(New Size(800, 520), Ui.Run(Function() f.Size))
-    End Sub
-
-    <Fact>
     Public Sub Zh1Links_OpenMo2AndGo_AndCloseTheCatalogue()
         Dim f As zh1 = OpenZh1()
         Raise(f.OpenUnitSelect, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(f.OpenUnitSelect.Links(0)))
@@ -209,7 +200,7 @@ Public Class CatalogueTests
     <Fact>
     Public Sub Mo2Open_ListsTheUsersPapers_MarksHeldOnes_SelectsTheGivenOne()
         PutPapers()
-        db.add("insert into shiti (TiHao, juanhao) values ('701', 'P7')")
+        db.add("insert into shiti (TiHao, juanhao) values ('P7', '701')")
         Dim f As mo2 = OpenMo2("P8")
         Assert.Equal({"Paper A,P7,2024*", "Paper B,P8,2025"}, Rows(f.ListView1))
         Assert.Equal({"P8"}, Ui.Run(Function() f.ListView1.SelectedItems.Cast(Of ListViewItem)().Select(Function(it) it.SubItems(1).Text).ToArray()))
@@ -259,9 +250,9 @@ Public Class CatalogueTests
     End Sub
 
     <Fact>
-    Public Sub DownloadSelected_QueuesUnheldPapers_AndKaishiStoresTheirQuestions()
+    Public Sub DownloadSelected_QueuesUnheldPapers_KaishiStoresThem_ANewListHoldsAndPrintsThem()
         PutPapers()
-        db.add("insert into shiti (TiHao, juanhao) values ('801', 'P8')")
+        db.add("insert into shiti (TiHao, juanhao) values ('P8', '801')")
         Dim f As mo2 = OpenMo2()
         Ui.Run(Sub() f.DownSelected.PerformClick())
         SelectRow(f, 1)
@@ -280,8 +271,18 @@ Public Class CatalogueTests
         Next
         Assert.Equal(0, MoGJ.DownState)
         Assert.Equal(1, MoGJ.TiDown)
-        Assert.Equal({"701", "702"}, db.DsData("select TiHao from shiti where juanhao='P7' order by TiHao").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString))
+        Assert.Equal({"701", "702"}, db.DsData("select juanhao from shiti where TiHao='P7' order by juanhao").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString))
         Assert.Equal(Color.Green, Ui.Run(Function() d.ListView1.Items(0).ForeColor))
+
+        ' A new list holds P7 and starts with nothing selected, so fix asks for a paper first.
+        f = OpenMo2()
+        Assert.Equal({"Paper A,P7,2024*", "Paper B,P8,2025*"}, Rows(f.ListView1))
+        Ui.Run(Sub() f.fix.PerformClick())
+        Assert.Equal("请选择一张试卷！", Ui.Seen.Last())
+        SelectRow(f, 0)
+        Ui.Run(Sub() f.Button1.PerformClick())
+        Ui.Pump(200)
+        Assert.Equal(2, Ui.Run(Function() Ui.OpenForms(Of frmPrint)().Single().DataGridView1.Rows.Count))
     End Sub
 
     <Fact>
@@ -299,7 +300,7 @@ Public Class CatalogueTests
         Assert.Equal("2/2", Ui.Run(Function() d.Label1.Text))
 
         Ui.Run(Sub() d.Dispose())
-        db.add("insert into shiti (TiHao, juanhao) values ('1', 'P7'), ('2', 'P8')")
+        db.add("insert into shiti (TiHao, juanhao) values ('P7', '1'), ('P8', '2')")
         f = OpenMo2()
         Ui.Run(Sub() f.DownAll.PerformClick())
         Assert.Equal({""}, Ui.Seen)

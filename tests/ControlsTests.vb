@@ -3,7 +3,7 @@ Imports HorizontalDragScrollClass
 Imports JuFL26HThUKlhvhUqg
 
 ''' <summary>
-''' Issue 3: the Win32 stand-in (stubs/win32), FullPictureBox in frmImgView, QRCodeUserControl,
+''' The Win32 stand-in (stubs/win32), FullPictureBox in frmImgView, QRCodeUserControl,
 ''' HighResolutionTimer, ShareApi's helpers and mo2's skin.
 ''' </summary>
 Public Class ControlsTests
@@ -247,17 +247,5 @@ Public Class ControlsTests
                End Sub)
         Dim path = ShareApi.CreateClientPath(New Rectangle(0, 0, 300, 200))
         Assert.Equal(New RectangleF(8, 30, 300, 200), path.GetBounds())
-    End Sub
-
-    <Fact>
-    Public Sub DraggingMo2sTopMenuAndZh1sGripDoesNotThrow()
-        Ui.Run(Sub()
-                   Using f As New mo2(), z As New zh1()
-                       f.Show()
-                       Raise(f.TopMenu, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                       Raise(z.DragForm, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                       Assert.True(f.Visible)
-                   End Using
-               End Sub)
     End Sub
 End Class

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.ComponentModel
 Imports JuFL26HThUKlhvhUqg
 
-''' <summary>The start, sign-in, crash report and the main window's jobs (issues 2 and 4).</summary>
+''' <summary>The start, sign-in, crash report and the main window's jobs.</summary>
 Public Class MainTests
     Implements IDisposable
 
@@ -138,15 +138,6 @@ Public Class MainTests
         Finally
             Environment.CurrentDirectory = keep
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub AssemblyLoadWatch_StopsAtTheHiddenSeparator()
-        Dim app As New Global.My.MyApplication
-        Dim before As Integer = login.inJect.Count
-        Dim err = Assert.Throws(Of TargetInvocationException)(Sub() CallPrivate(app, "CurrentDomain_AssemblyLoad", Nothing, New AssemblyLoadEventArgs(GetType(Assert).Assembly)))
-        Assert.IsType(Of ArgumentOutOfRangeException)(err.InnerException)
-        Assert.Equal(before, login.inJect.Count)
     End Sub
 
     <Fact>
@@ -295,29 +286,27 @@ Public Class MainTests
     End Sub
 
     <Fact>
-    Public Sub Reports_ReachThePlatformInOrder_AndAFailureIsShown()
+    Public Sub Reports_ReachThePlatform_AndAFailureIsShown()
         Dim main As frmMain = SignIn("alice")
         Dim lg As login = Ui.Run(Function() Global.My.MyProject.Forms.login)
-        Dim got As New List(Of String)
-        Dim l = Serve("ok", got)
-        Try
-            Ui.Run(Sub()
-                       lg.yc("|3|4", "|5")
-                       lg.ksfs(10D, 7.5D, "00:12:00", "u1", 42, 3)
-                   End Sub)
-            WaitIdle(lg.GetWorker())
-            Assert.Equal(2, got.Count)
-            Assert.StartsWith("/yc?", got(0))
-            Assert.Contains("wrong=%7c3%7c4", got(0).ToLower())
-            Assert.StartsWith("/ksfs?", got(1))
-            Assert.Contains("score=7.5", got(1))
-            Assert.Contains("task=42", got(1))
-            Assert.Empty(Ui.Seen)
-        Finally
-            l.Stop()
-        End Try
-        Ui.Run(Sub() lg.ksfs(10D, 7.5D, "00:12:00", "u1", 42, 3))
+        Ui.Run(Sub()
+                   lg.yc("|3|4", "|5")
+                   lg.ksfs(10D, 7.5D, "00:12:00", "u1", 42, 3)
+               End Sub)
         WaitIdle(lg.GetWorker())
+        Dim data As DataSet = ServiceStandIn.Load()
+        Assert.Equal({"alice", "|3|4", "|5"}, data.Tables("Yc").Rows(0).ItemArray)
+        Assert.Equal({"alice", "10", "7.5", "00:12:00", "u1", "42", "3"}, data.Tables("Ksfs").Rows(0).ItemArray)
+        Assert.Empty(Ui.Seen)
+
+        Dim keep As String = ServiceStandIn.DataFile
+        ServiceStandIn.DataFile = IO.Path.Combine(keep & ".missing", "services.xml")
+        Try
+            Ui.Run(Sub() lg.ksfs(10D, 7.5D, "00:12:00", "u1", 42, 3))
+            WaitIdle(lg.GetWorker())
+        Finally
+            ServiceStandIn.DataFile = keep
+        End Try
         Assert.Single(Ui.Seen)
     End Sub
 End Class

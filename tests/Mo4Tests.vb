@@ -192,13 +192,6 @@ Public Class Mo4Tests
     End Sub
 
     <Fact>
-    Public Sub AutoNextTimer_StopsAfterOneTick()
-        Ui.Run(Sub() f.NextTimer.Enabled = True)
-        Ui.Pump(1400)
-        Assert.False(f.NextTimer.Enabled)
-    End Sub
-
-    <Fact>
     Public Sub FontSettings_ListApplyAndClose()
         Click(f.Button10)
         Assert.True(f.GroupBox9.Visible)

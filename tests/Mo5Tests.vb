@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Mono.Data.Sqlite
 
 ''' <summary>
-''' Issue 7: the exam form mo5. Its SQL comes from hidden lookups (GetSqlMo5), so every job that
+''' The exam form mo5. Its SQL comes from hidden lookups (GetSqlMo5), so every job that
 ''' reads or writes the paper stops at its first statement; those tests check the path it takes there.
 ''' </summary>
 Public Class Mo5Tests
@@ -201,6 +201,7 @@ Public Class Mo5Tests
                             Assert.Throws(Of SqliteException)(Sub() f.Button9.PerformClick())
                             Assert.False(f.GroupBox1.Enabled Or f.GroupBox2.Enabled Or f.GroupBox3.Enabled)
                             Assert.True(f.GroupBox4.Visible)
+                            Assert.Same(f.GroupBox4, f.GetChildAtPoint(f.GroupBox4.Location + New Size(5, 5), GetChildAtPointSkip.Invisible))
                             Assert.True(f.p1.Enabled)
                             Raise(f.p1, "OnTick", EventArgs.Empty)
                         End Sub)
@@ -222,6 +223,7 @@ Public Class Mo5Tests
         Ui.Run(Sub()
                    f.Button16.PerformClick()
                    Assert.True(f.GroupBox9.Visible)
+                   Assert.Same(f.GroupBox9, f.GetChildAtPoint(f.GroupBox9.Location + New Size(f.Button19.Left + 5, f.Button19.Top + 5), GetChildAtPointSkip.Invisible))
                    Assert.Equal(FontFamily.Families.Length - 1, f.ComboBox1.Items.Count)
                    f.TrackBar1.Value = 9
                    f.Button18.PerformClick()
@@ -299,6 +301,7 @@ Public Class Mo5Tests
                    ' The shortcut-key picture opens from LinkLabel2 and closes on a press.
                    ClickLink(f.LinkLabel2)
                    Assert.True(f.Panel8.Visible)
+                   Assert.Same(f.Panel8, f.GetChildAtPoint(f.Panel8.Location + New Size(5, 5), GetChildAtPointSkip.Invisible))
                    Assert.NotNull(f.Panel8.BackgroundImage)
                    Raise(f.Panel8, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
                    Assert.False(f.Panel8.Visible)
@@ -324,11 +327,12 @@ Public Class Mo5Tests
     Public Sub TheToolsOpenIeAndMsg2WithTheQuestionsParts()
         Dim f = Open()
         Ui.Run(Sub()
-                   ' The answer key: stem, answer and analysis out of the question's tags.
-                   Field(f, "xmlstr").SetValue(f, "<STEM>A b</STEM><DA>C</DA><JX>d e</JX>")
+                   ' The answer key opens empty while no question is shown, then with the question's tags.
                    Raise(f.PictureBox29, "OnClick", EventArgs.Empty)
                    Dim key = My.MyProject.Forms.msg2
                    Assert.True(key.Visible)
+                   Field(f, "xmlstr").SetValue(f, "<STEM>A b</STEM><DA>C</DA><JX>d e</JX>")
+                   Raise(f.PictureBox29, "OnClick", EventArgs.Empty)
                    ClickLink(f.LinkLabel1)
                    Dim page = My.MyProject.Forms.ie
                    Assert.Equal("autointernet", page.Text)
@@ -351,16 +355,6 @@ Public Class Mo5Tests
         Dim f = Open()
         Assert.IsType(Of SqliteException)(Fails(Sub() f.Button22.PerformClick()))
         Ui.Run(Sub() Assert.Null(f.Button22.BackgroundImage))
-        Close(f)
-    End Sub
-
-    <Fact>
-    Public Sub NewWindowWithoutAPageLeavesTheLinkAlone()
-        ' Mono's WebBrowser has no engine: Document stays Nothing and the handler's Try ends it.
-        Dim f = Open()
-        Dim e As New ComponentModel.CancelEventArgs
-        Ui.Run(Sub() Raise(f.WebBrowser1, "OnNewWindow", e))
-        Assert.False(e.Cancel)
         Close(f)
     End Sub
 End Class

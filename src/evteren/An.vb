@@ -1,5 +1,5 @@
 Namespace evteren
-    ''' <summary>A window its callers only open (DESIGN section 6): a plain form.</summary>
+    ''' <summary>A window its callers only open: a plain form.</summary>
     Public Class An
         Inherits Form
 

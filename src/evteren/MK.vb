@@ -29,7 +29,7 @@ Namespace evteren
 
         ''' <summary>The first group of the pattern's first match in input, or "".</summary>
         Public Function zhengzechaxun(ByVal pattern As String, ByVal input As String) As String
-            Dim m As Match = Regex.Match(input, pattern)
+            Dim m As Match = Regex.Match(If(input, ""), pattern)
             Return If(m.Success, m.Groups(1).Value, "")
         End Function
 

@@ -5,7 +5,7 @@ Namespace evteren
     ''' <summary>
     ''' The download window: ListView1 holds the queued papers (id, name and two cells of details);
     ''' kaishi() fetches each paper's questions from the platform into the local shiti table
-    ''' (TiHao = question id, juanhao = paper id), marking each row green when stored, red when the
+    ''' (TiHao = paper id, juanhao = question id), marking each row green when stored, red when the
     ''' platform has none.
     ''' </summary>
     Public Class download
@@ -46,8 +46,8 @@ Namespace evteren
                 Dim questions As DataTable = ShareApi.PzService.ShiJuanTiMu(ids(i))
                 Dim local As DataTable = db.DsData("select TiHao, juanhao from shiti")
                 For Each q As DataRow In questions.Rows
-                    If local.Select("TiHao='" & q("tiId").ToString.Replace("'", "''") & "'").Length = 0 Then
-                        local.Rows.Add(q("tiId"), ids(i))
+                    If local.Select("TiHao='" & ids(i).Replace("'", "''") & "' and juanhao='" & q("tiId").ToString.Replace("'", "''") & "'").Length = 0 Then
+                        local.Rows.Add(ids(i), q("tiId"))
                     End If
                 Next
                 db.update(local.DefaultView, "select TiHao, juanhao from shiti")

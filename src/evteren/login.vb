@@ -11,7 +11,7 @@ Partial Public Class login
     ''' <summary>Programs loaded into the process that are not known (MyApplication's AssemblyLoad watch).</summary>
     Public Shared inJect As New Dictionary(Of String, String)
     Private Shared notifyOwner As Control
-    Private ReadOnly reports As New Queue(Of KeyValuePair(Of String, Specialized.NameValueCollection))
+    Private ReadOnly reports As New Queue(Of Action)
     Public blMainMuen As Boolean
 
     Public Sub New()
@@ -62,33 +62,31 @@ Partial Public Class login
 
     ''' <summary>Reports the question ids answered wrong and right to the platform.</summary>
     Public Sub yc(ByVal wrongIds As String, ByVal rightIds As String)
-        Report("yc", New Specialized.NameValueCollection From {{"user", ds.PRDBZKD.nameid}, {"wrong", wrongIds}, {"right", rightIds}})
+        Report(Sub() ds.PRDBZKD.webService.yc(ds.PRDBZKD.nameid, wrongIds, rightIds))
     End Sub
 
     ''' <summary>Reports a marked exam's score to the platform's task.</summary>
     Public Sub ksfs(ByVal total As Decimal, ByVal score As Decimal, ByVal timeText As String, ByVal userCode As String, ByVal taskId As Integer, ByVal groupId As Object)
-        Report("ksfs", New Specialized.NameValueCollection From {{"user", ds.PRDBZKD.nameid}, {"total", CStr(total)}, {"score", CStr(score)}, {"time", timeText}, {"code", userCode}, {"task", CStr(taskId)}, {"group", CStr(groupId)}})
+        Report(Sub() ds.PRDBZKD.webService.ksfs(ds.PRDBZKD.nameid, total, score, timeText, userCode, taskId, groupId))
     End Sub
 
-    Private Sub Report(ByVal name As String, ByVal values As Specialized.NameValueCollection)
+    Private Sub Report(ByVal send As Action)
         SyncLock reports
-            reports.Enqueue(New KeyValuePair(Of String, Specialized.NameValueCollection)(name, values))
+            reports.Enqueue(send)
         End SyncLock
         If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
     End Sub
 
-    ''' <summary>Sends the queued reports to the platform's address; a failure is shown when the work ends.</summary>
+    ''' <summary>Sends the queued reports to the platform in order; a failure is shown when the work ends.</summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        Using wc As New Net.WebClient
-            While True
-                Dim r As KeyValuePair(Of String, Specialized.NameValueCollection)
-                SyncLock reports
-                    If reports.Count = 0 Then Exit While
-                    r = reports.Dequeue()
-                End SyncLock
-                wc.UploadValues(ds.PRDBZKD.bgwpp & r.Key, r.Value)
-            End While
-        End Using
+        While True
+            Dim send As Action
+            SyncLock reports
+                If reports.Count = 0 Then Exit While
+                send = reports.Dequeue()
+            End SyncLock
+            send()
+        End While
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted

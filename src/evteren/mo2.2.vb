@@ -19,7 +19,7 @@ Partial Public Class mo2
         Try
             ListView1.Items.Clear()
             Dim held As New List(Of String)
-            For Each r As DataRow In accData.DsData("select distinct juanhao from shiti").Rows
+            For Each r As DataRow In accData.DsData("select distinct TiHao from shiti").Rows
                 held.Add(r(0).ToString)
             Next
             Dim b As String = ds.PRDBZKD.webService.shijuanliebiao3(MoGJ.UserId, ds.PRDBZKD.CSJB, "", "", 0, 0, ds.PRDBZKD.lessonId, ds.PRDBZKD.gradeId, MoGJ.UserName)
@@ -32,6 +32,7 @@ Partial Public Class mo2
                 If held.Contains(x(1)) Then item.ImageKey = DownKey
                 If x(1) = strJuanId Then item.Selected = True
             Next
+            ListView1_SelectedIndexChanged(ListView1, EventArgs.Empty)
         Catch ex As Exception
             MsgBoxEx.ShowWarning(ex)
         End Try

@@ -84,7 +84,7 @@ Try
 
                 MarkAnswer(str2)
 
-                ' With CheckBox1 checked, showing the answer is left to timerDaan rather than done
+                ' With CheckBox1 checked, showing the answer is left to NextTimer rather than done
                 ' here.
                 If CheckBox1.Checked = True Then
                     NextTimer.Enabled = True

@@ -136,9 +136,8 @@ Partial Public Class mo5
             NowRows.RowFilter = "zhuangtai=0"
             If NowRows.Count > 0 Then
                 NowRows.Item(0)("zhuangtai") = 1
-                ' mo5's own statements: its rows (zhuangtai, curid) are not mo4's order rows (shunxu, sort).
-                acc0.add(clsDll.GetSqlMo5(52))
-                acc0.add(clsDll.GetSqlMo5(53))
+                acc0.add(clsDll.GetSqlMo4(52))
+                acc0.add(clsDll.GetSqlMo4(53))
             End If
         Catch y as Exception
                

@@ -144,6 +144,10 @@ Partial Public Class mo5
         ListView2.Columns.Add("", 90)
         Panel17 = Put(New Panel With {.Visible = False}, "Panel17", GroupBox4, 10, 590, 540, 40, "")
         Button1 = Put(New Button, "Button1", Panel17, 0, 6, 96, 28)
+        ' The results, the shortcut picture and the settings show above the page.
+        GroupBox4.BringToFront()
+        Panel8.BringToFront()
+        GroupBox9.BringToFront()
 
         AddHandler ClockTimer.Tick, AddressOf ClockTimer_Tick
         AddHandler Timer1.Tick, AddressOf Label13_Click

@@ -1,6 +1,6 @@
 ' Stand-in for the obfuscator's run time (outside code that can't be had). It decodes nothing:
 ' each numbered lookup answers with its own number, "#" & n, so distinct lookups stay distinct,
-' and the start-up hooks do nothing. See shared/DESIGN.md section 2.
+' and the start-up hooks do nothing.
 Namespace nXSohqdR04NOO0Kdu9
     Public Class pwPXs6CEcSQAeFMSmG
         Public Shared Function kDOwuoFEqS5(ByVal n As Integer) As String

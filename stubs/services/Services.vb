@@ -1,7 +1,7 @@
-' Stand-in for the exam platform's web services (the server can't be had; shared/DESIGN.md section 4).
+' Stand-in for the exam platform's web services (the server can't be had).
 ' evteren.pz.pz and evteren.emf.emf are the two proxies; they answer the members the program calls
 ' from a local data file they keep (services.xml beside the program: notices per user, replies,
-' paper lists, questions), with real filtering and removal. Their address is the setting
+' paper lists, questions, and the reports of answers and scores), with real filtering and removal. Their address is the setting
 ' "ServiceUrl" (App.config appSettings), pointing at this machine.
 Imports System.Net
 
@@ -19,6 +19,8 @@ Namespace evteren
             ds.Tables.Add(NewTable("ShiJuan", "userId", "id", "lessonId", "gradeId", "record"))
             ds.Tables.Add(NewTable("TiMu", "tiId", "record"))
             ds.Tables.Add(NewTable("JuanTi", "juanId", "tiId"))
+            ds.Tables.Add(NewTable("Yc", "user", "wrong", "right"))
+            ds.Tables.Add(NewTable("Ksfs", "user", "total", "score", "time", "code", "task", "group"))
             If IO.File.Exists(DataFile) Then ds.ReadXml(DataFile, XmlReadMode.IgnoreSchema)
             Return ds
         End Function
@@ -60,6 +62,22 @@ Namespace evteren
                 If r("trueName").ToString = trueName Then r.Delete()
             Next
             ds.AcceptChanges()
+            ds.WriteXml(DataFile)
+        End Sub
+
+        ''' <summary>Keeps the user's report of the question ids answered wrong and right.</summary>
+        Public Sub yc(ByVal trueName As String, ByVal wrongIds As String, ByVal rightIds As String)
+            Keep("Yc", trueName, wrongIds, rightIds)
+        End Sub
+
+        ''' <summary>Keeps a marked exam's score for the platform's task.</summary>
+        Public Sub ksfs(ByVal trueName As String, ByVal total As Decimal, ByVal score As Decimal, ByVal timeText As String, ByVal userCode As String, ByVal taskId As Integer, ByVal groupId As Object)
+            Keep("Ksfs", trueName, total, score, timeText, userCode, taskId, groupId)
+        End Sub
+
+        Private Shared Sub Keep(ByVal table As String, ByVal ParamArray values As Object())
+            Dim ds As DataSet = Load()
+            ds.Tables(table).Rows.Add(values)
             ds.WriteXml(DataFile)
         End Sub
 

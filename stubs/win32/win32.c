@@ -1,7 +1,7 @@
 /* Stand-in for the Windows DLLs (user32, kernel32, shell32) that the program calls and that
  * can't be had on Linux. Built by src/App.vbproj into libwin32.so beside App.exe; src/App.config
- * maps the DLL names to it with Mono <dllmap> entries. Only the functions the jobs reach are here
- * (shared/DESIGN.md section 4). Strings arrive as UTF-8 (Mono's ANSI marshalling). */
+ * maps the DLL names to it with Mono <dllmap> entries. Only the functions the jobs reach are here.
+ * Strings arrive as UTF-8 (Mono's ANSI marshalling). */
 #include <ctype.h>
 #include <stdio.h>
 #include <stdlib.h>
