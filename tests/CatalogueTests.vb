@@ -260,6 +260,7 @@ Public Class CatalogueTests
         Assert.Equal({"", ""}, Ui.Seen)
         Assert.False(f.IsDisposed)
 
+        Ui.Run(Sub() f.ListView1.Items(1).Selected = False)
         SelectRow(f, 0)
         Ui.Run(Sub() f.DownSelected.PerformClick())
         Assert.True(f.IsDisposed)
