@@ -187,6 +187,10 @@ Public Class Mo4Tests
         Assert.ThrowsAny(Of Exception)(Sub() Click(f.Button12))
         Assert.Equal("1", f.Label5.Text)
         Assert.Equal(Color.Gold, f.ListView1.Items(0).BackColor)
+        ' Confirmed again once its statement has run (Tag 1): counted once.
+        Ui.Run(Sub() f.ListView1.Items(0).Tag = 1)
+        Assert.ThrowsAny(Of Exception)(Sub() Click(f.Button12))
+        Assert.Equal("1", f.Label5.Text)
         Assert.Contains(Hidden, Assert.ThrowsAny(Of Exception)(Sub() Click(f.Button2)).Message)
         Assert.Contains(Hidden, Assert.ThrowsAny(Of Exception)(Sub() Link(f.LinkLabel5)).InnerException.InnerException.Message)
     End Sub
@@ -343,6 +347,9 @@ Public Class Mo4Tests
         GongYong.UserRecord.ExitTimeText = ""
         Ui.Run(Sub() f.Close())
         Assert.NotEqual("", GongYong.UserRecord.ExitTimeText)
+        ' The paper's statistics, worked out after closing, stop at their hidden statement: shown.
+        Ui.Pump(1500)
+        Assert.Contains(Ui.Seen, Function(s) s.Contains(Hidden))
     End Sub
 
     <Fact>

@@ -56,9 +56,9 @@ Namespace evteren
 
             Dim j As Integer = 0
 
-            ' g starts from the row's ids value and is written to zcs, one higher when the answer
-            ' differs from zhidao; e.g. ids 2 and a wrong answer give zcs=3.
-            g = Val(b(0).Item("ids").ToString)
+            ' g starts from the row's stored zcs and is written back to zcs, one higher when the
+            ' answer differs from zhidao; e.g. zcs 2 and a wrong answer give zcs=3.
+            g = Val(b(0).Item("zcs").ToString)
             ' Val yields 0 for blank or non-numeric text, so an empty cznb gives znb=1; cznb 4
             ' gives znb=5.
             j = CInt(Val(b(0).Item("cznb").ToString)) + 1
@@ -389,7 +389,7 @@ Namespace evteren
         End Sub
 
         ''' <summary>
-        ''' The same flow as PictureBox2_Click, with the E picture shown as chosen.
+        ''' The same flow as PictureBox2_Click, with E as the chosen option.
         ''' </summary>
         Private Sub PictureBox5_Click(ByVal b As Object, ByVal c As EventArgs) Handles PictureBox5.Click
             Try
@@ -419,7 +419,7 @@ Namespace evteren
 
                         t1 = ""
                         Dim rightAnswer As String = ee(0).Item("zhidao").ToString.PadRight(Wlen, "0")
-                        t1 = "1".PadRight(Wlen, "0")
+                        t1 = "E".PadRight(Wlen, "0")
                         If rightAnswer = t1 Then
                             t2 = 1
                         Else

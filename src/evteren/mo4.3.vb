@@ -51,9 +51,9 @@ Try
                 ' Padding to the answer's own length leaves it unchanged, so the answer must match
                 ' str2 character for character.
                 Dim otherstr = dv(0).Item("answer").ToString.PadRight(numlen, "0")
-                ' The key is padded with "0" up to the stored answer's length. For a 4-character
-                ' answer this gives "正确00".
-                str2 = "正确".PadRight(numlen, "0")
+                ' The key is padded with "0" up to the stored answer's length. For a 3-character
+                ' answer this gives "F00".
+                str2 = "F".PadRight(numlen, "0")
                 If otherstr = str2 Then
                     datadef = "1"
 
@@ -174,7 +174,7 @@ Try
                 Dim numlen = dv(0).Item("answer").ToString.Length
                 str2 = ""
                 Dim otherstr = dv(0).Item("answer").ToString.PadRight(numlen, "0")
-                str2 = "正确".PadRight(numlen, "0")
+                str2 = "0".PadRight(numlen, "0")
                 If otherstr = str2 Then
                     datadef = "1"
 
@@ -273,7 +273,7 @@ Try
             If dv.Count = 1 Then
 
                 If dx2.Text = "0" Then
-                    PictureBox10.Image = LB1("dx1")
+                    PictureBox10.Image = LB1("dx")
                     dx2.Text = "1"
                 Else
                     PictureBox10.Image = LB1("dx2")
@@ -312,7 +312,7 @@ Try
             Dim dv As New DataView(adocurr.DsData(s))
             If dv.Count = 1 Then
                 If dx3.Text = "0" Then
-                    PictureBox11.Image = LB1("dx3")
+                    PictureBox11.Image = LB1("dx")
                     dx3.Text = 1
                 Else
                     PictureBox11.Image = LB1("dx3")
@@ -349,7 +349,7 @@ Try
             Dim dv As New DataView(adocurr.DsData(s))
             If dv.Count = 1 Then
                 If dx4.Text = "0" Then
-                    PictureBox12.Image = LB1("dx1")
+                    PictureBox12.Image = LB1("dx")
                     dx4.Text = 1
                 Else
                     PictureBox12.Image = LB1("dx4")

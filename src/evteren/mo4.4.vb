@@ -178,11 +178,11 @@ Partial Public Class mo4
         If Button12.Text = clsDll.u3Str(2828) Then
             If TextBox3.Text = "" Then TextBox3.Text = clsDll.u3Str(4652)
             If Label21.Text = 4 Then
-                Label5.Text = Label5.Text + 1
+                If ListView1.Items(CInt(ids.Text) - 1).Tag <> 1 Then Label5.Text = Label5.Text + 1
                 ListView1.Items(CInt(ids.Text) - 1).BackColor = System.Drawing.Color.Gold
                 ccColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
 
-                lbl8Value = String.Format(clsDll.GetSqlMo4(20), TextBox3.Text.Replace(clsDll.u3Str(4658), ""), ids.Text)
+                lbl8Value = String.Format(clsDll.GetSqlMo4(20), TextBox3.Text.Replace(clsDll.u3Str(4658), "").Replace("'", "''"), ids.Text)
                 acc.add(lbl8Value)
                 Me.ListView1.Items(CInt(ids.Text) - 1).Tag = 1
                 If markByRow = 1 Then

@@ -89,10 +89,9 @@ Partial Public Class mo4
                         Exit Sub
                     End If
                     Dim dat As String
-                    ' Only "*" and "/" are escaped in daan and ctime, as %2a and %2f; other
-                    ' characters go out as stored. Only the b value is fully URL-encoded. The w=98
-                    ' matches the 98 sent to HuoQuTiMu.
-                    dat = "h=" + dv1(0)("daan").ToString().Replace("*", "%2a").Replace("/", "%2f") + "&t=" + dv1(0)("shijian").ToString() + "&c=" + dv1(0)("ctime").ToString().Replace("*", "%2a").Replace("/", "%2f") + "&tid=" + dv1(0)("id").ToString() + "&w=" + CStr(98) + "&b=" + System.Web.HttpUtility.UrlEncode(clsDll.GuDingJiaMi(tiid.Text))
+                    ' Every value is URL-encoded; "*" in daan and ctime still goes out as %2a. The
+                    ' w=98 matches the 98 sent to HuoQuTiMu.
+                    dat = "h=" + System.Web.HttpUtility.UrlEncode(dv1(0)("daan").ToString()).Replace("*", "%2a") + "&t=" + System.Web.HttpUtility.UrlEncode(dv1(0)("shijian").ToString()) + "&c=" + System.Web.HttpUtility.UrlEncode(dv1(0)("ctime").ToString()).Replace("*", "%2a") + "&tid=" + System.Web.HttpUtility.UrlEncode(dv1(0)("id").ToString()) + "&w=" + CStr(98) + "&b=" + System.Web.HttpUtility.UrlEncode(clsDll.GuDingJiaMi(tiid.Text))
                     Dim bs() As Byte
                     bs = System.Text.Encoding.UTF8.GetBytes(dat)
                     Dim s2 As String
@@ -155,7 +154,7 @@ Partial Public Class mo4
             End If
 
         Catch ex As Exception
-
+            MsgBoxEx.ShowWarning(ex)
         End Try
     End Sub
     Private Sub GengXinTiMu()
@@ -301,7 +300,7 @@ Partial Public Class mo4
             End If
         End If
         sval = sval.Replace("：", "")
-        msg2.WebBrowser3.DocumentText = "<script src=" + Chr(34) + "/js/jquery-1.7.2.min.js" + Chr(34) + "></script>" + AppDomain.CurrentDomain.BaseDirectory + "</script><script src=" + Chr(34) + "echarts.min.js" + Chr(34) + "></script><div id=""outmain"">" + sval + "</div><script src=" + Chr(34) + "chuli.js" + Chr(34) + "></script>"
+        msg2.WebBrowser3.DocumentText = "<script src=" + Chr(34) + "/js/jquery-1.7.2.min.js" + Chr(34) + "></script><base href=" + Chr(34) + New Uri(AppDomain.CurrentDomain.BaseDirectory).AbsoluteUri + Chr(34) + "><script src=" + Chr(34) + "echarts.min.js" + Chr(34) + "></script><div id=""outmain"">" + sval + "</div><script src=" + Chr(34) + "chuli.js" + Chr(34) + "></script>"
         msg2.Show()
     End Sub
     Private Sub ShowFontSettings(ByVal b As Object, ByVal c As EventArgs)

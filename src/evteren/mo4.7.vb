@@ -290,6 +290,7 @@ Partial Public Class mo4
             GongYong.UserRecord.UploadUserInfo(-1)
 
         Catch ex As Exception
+            MsgBoxEx.ShowWarning(ex)
         End Try
     End Sub
 End Class
