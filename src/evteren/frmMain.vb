@@ -87,20 +87,20 @@ Partial Public Class frmMain
             ' This view also holds the rows just added, so new notices can appear in the list.
             For i = 0 To zdDataview2.Count - 1
                 zdStr2 = c_fubu
-                ' The onclick markup is left open here. Each row adds "'/>" to close it, and all
+                ' The onclick markup is left open here. Each row adds "') />" to close it, and all
                 ' three branches build the same row.
                 newstr = "<input value='查看' class='btnCss' type='button'  onclick=window.open('showGzmd.aspx?gid=" & zdDataview2(i).Item("gid").ToString
                 If zdDataview2(i).Item("bodyStr").ToString.Length = 0 Then
                     If zdDataview2(i).Item("sendName").ToString.Length = 0 Then
-                        zdStr = zdStr & "<tr height=25><td>" & newstr & "'/></td> <td>" & zdStr2 & zdDataview2(i).Item("pName").ToString _
-                        & "</a></td><td  title=""" & newstr & "'/></td></tr></table></td></tr>"
+                        zdStr = zdStr & "<tr height=25><td>" & newstr & "') /></td> <td>" & zdStr2 & zdDataview2(i).Item("pName").ToString _
+                        & "</a></td><td  title="""">" & newstr & "') /></td></tr></table></td></tr>"
                     Else
-                        zdStr = zdStr & "<tr height=25><td>" & newstr & "'/></td> <td>" & zdStr2 & zdDataview2(i).Item("pName").ToString _
-                        & "</a></td><td  title=""" & newstr & "'/></td></tr></table></td></tr>"
+                        zdStr = zdStr & "<tr height=25><td>" & newstr & "') /></td> <td>" & zdStr2 & zdDataview2(i).Item("pName").ToString _
+                        & "</a></td><td  title="""">" & newstr & "') /></td></tr></table></td></tr>"
                     End If
                 Else
-                    zdStr = zdStr & "<tr height=25><td>" & newstr & "'/></td> <td>" & zdStr2 & zdDataview2(i).Item("pName").ToString _
-                      & "</a></td><td  title=""" & newstr & "'/></td></tr></table></td></tr>"
+                    zdStr = zdStr & "<tr height=25><td>" & newstr & "') /></td> <td>" & zdStr2 & zdDataview2(i).Item("pName").ToString _
+                      & "</a></td><td  title="""">" & newstr & "') /></td></tr></table></td></tr>"
                 End If
 
                 jishu += 1
@@ -320,9 +320,9 @@ Partial Public Class frmMain
     End Sub
     Private Sub CmdDuihuan(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim dv As New DataView(adocmd.DsData(clsDll.GetSqlMain(13)))
-        ' Reads the first row with no count check. A non-empty cdkey is used as the address to
-        ' navigate to.
-        If dv(0).Item("cdkey").ToString = "" Then
+        ' No row, or an empty cdkey, means nothing is bound. A non-empty cdkey is used as the
+        ' address to navigate to.
+        If dv.Count = 0 OrElse dv(0).Item("cdkey").ToString = "" Then
             MsgBoxEx.ShowInfo("未绑定过随身考勤号，请先绑定！")
             Exit Sub
         End If
