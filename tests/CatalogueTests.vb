@@ -322,7 +322,7 @@ Public Class CatalogueTests
     <Fact>
     Public Sub PrintSelected_ShowsThePapersRows()
         PutPapers()
-        db.add("insert into shiti (TiHao, juanhao) values ('P7', 'x'), ('p7', 'y'), ('P8', 'z')")
+        db.add("insert into shiti (TiHao, juanhao) values ('P7', 'x'), ('p7', 'y'), ('P70', 'w'), ('P8', 'z')")
         Dim f As mo2 = OpenMo2()
         Ui.Run(Sub() f.Button1.PerformClick())
         Assert.Empty(Ui.OpenForms(Of frmPrint)())
@@ -331,8 +331,8 @@ Public Class CatalogueTests
         MoGJ.JuanSel = 0
         Ui.Run(Sub() f.Button1.PerformClick())
         Ui.Pump(200)
-        ' Equality matches P7 alone; LIKE also matches p7 (SQLite's LIKE ignores case).
-        Assert.Equal({1, 2}, Ui.OpenForms(Of frmPrint)().Select(Function(p) Ui.Run(Function() p.DataGridView1.Rows.Count)).OrderBy(Function(n) n))
+        ' Equality matches P7 alone; LIKE matches what starts with P7, p7 too (SQLite's LIKE ignores case).
+        Assert.Equal({1, 3}, Ui.OpenForms(Of frmPrint)().Select(Function(p) Ui.Run(Function() p.DataGridView1.Rows.Count)).OrderBy(Function(n) n))
         Assert.Empty(Ui.Seen)
     End Sub
 

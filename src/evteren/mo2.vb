@@ -175,11 +175,12 @@ Partial Public Class mo2
             End If
             Dim strTi As String = ListView1.SelectedItems(0).SubItems(1).Text
             Dim sqlX As String = ""
-            ' JuanSel = 1 compares TiHao for equality; any other value uses LIKE.
+            ' JuanSel = 1 compares TiHao for equality; any other value matches the TiHao values that
+            ' start with it (LIKE with a trailing %).
             If MoGJ.JuanSel = 1 Then
                 sqlX = "select * from ShiTi where TiHao='" & strTi.Replace("'", "''") & "'"
             Else
-                sqlX = "select * from ShiTi where TiHao like '" & strTi.Replace("'", "''") & "'"
+                sqlX = "select * from ShiTi where TiHao like '" & strTi.Replace("'", "''") & "%'"
             End If
 
             Dim frm As New frmPrint()

@@ -158,7 +158,7 @@ Partial Public Class zh1
                         End If
                         ' Kinds other than the three above leave names empty, so only 路径 restricts
                         ' the delete.
-                        sql = String.Format(clsDll.GetSqlZh1(14), names & 路径)
+                        sql = String.Format(clsDll.GetSqlZh1(14), 路径 & names)
                         jfktli.add(sql)
                         sx0()
                     End If
