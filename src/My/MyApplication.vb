@@ -81,26 +81,27 @@ Partial Friend Class MyApplication
             Dim screenSize As Point = New Point(Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
 
             ' Creating new Bitmap to store Image.
-            Dim bmp As Bitmap = New Bitmap(screenSize.X, screenSize.Y)
+            Using bmp As Bitmap = New Bitmap(screenSize.X, screenSize.Y)
 
-            ' Get graphics to paint with
-            Dim gr As Graphics = Graphics.FromImage(bmp)
+                ' Get graphics to paint with
+                Using gr As Graphics = Graphics.FromImage(bmp)
 
-            ' Create size object to store size of Bitmap
-            Dim capturesize As Size = New Size(screenSize.X, screenSize.Y)
+                    ' Create size object to store size of Bitmap
+                    Dim capturesize As Size = New Size(screenSize.X, screenSize.Y)
 
-            ' Copy screen image to Bitmap
-            gr.CopyFromScreen(coordinates, coordinates, capturesize)
-            ' Release resources.
-            gr.Dispose()
+                    ' Copy screen image to Bitmap
+                    gr.CopyFromScreen(coordinates, coordinates, capturesize)
+                    ' Release resources.
+                End Using
 
-            ' if path already exists, then delete first.
-            If IO.File.Exists(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(818)) Then
-                ' Any earlier screenshot is replaced, so only the latest crash is kept.
-                IO.File.Delete(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(818))
-            End If
-            ' save Bitmap to path.
-            bmp.Save(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(818), System.Drawing.Imaging.ImageFormat.Jpeg)
+                ' if path already exists, then delete first.
+                If IO.File.Exists(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(818)) Then
+                    ' Any earlier screenshot is replaced, so only the latest crash is kept.
+                    IO.File.Delete(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(818))
+                End If
+                ' save Bitmap to path.
+                bmp.Save(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(818), System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
 
         Catch ex As Exception
 

@@ -274,12 +274,12 @@ Partial Public Class frmMain
             ' the caller.
             wreq.Timeout = 30000
             wreq.ReadWriteTimeout = 30000
-            Dim hwrs As HttpWebResponse = wreq.GetResponse()
-            Dim mystream As Stream = hwrs.GetResponseStream()
-            Dim reader As StreamReader = New StreamReader(mystream, Encoding.UTF8)
-            temppath = reader.ReadToEnd()
-            hwrs.Close()
-            reader.Close()
+            Using hwrs As HttpWebResponse = wreq.GetResponse()
+                Dim mystream As Stream = hwrs.GetResponseStream()
+                Using reader As StreamReader = New StreamReader(mystream, Encoding.UTF8)
+                    temppath = reader.ReadToEnd()
+                End Using
+            End Using
 
             Return temppath
         Catch wex As WebException
