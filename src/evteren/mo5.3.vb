@@ -60,7 +60,8 @@ Partial Public Class mo5
     End Sub
 
     ''' <summary>
-    ''' Same flow as dx1_Click for PictureBox8, also gated on Label21 being 3.
+    ''' Same flow as dx1_Click for PictureBox8, also gated on Label21 being 3. The pictures swap
+    ''' and the choice is written as "1" padded with zeros, where dx1_Click writes only zeros.
     ''' </summary>
     Private Sub dx2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox8.Click
         If chk1 = 0 Then Exit Sub
@@ -68,13 +69,13 @@ Partial Public Class mo5
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
             If oDt.Count = 1 Then
-                PictureBox7.ImageLocation = System.AppDomain.CurrentDomain.BaseDirectory & "movie\完好.jpg"
-                PictureBox8.ImageLocation = System.AppDomain.CurrentDomain.BaseDirectory & "movie\问题.jpg"
+                PictureBox7.ImageLocation = System.AppDomain.CurrentDomain.BaseDirectory & "movie\问题.jpg"
+                PictureBox8.ImageLocation = System.AppDomain.CurrentDomain.BaseDirectory & "movie\完好.jpg"
                 Dim t1Len As Integer = oDt(0)("answer").ToString.Length
                 Dim t1, t2 As String
                 t1 = ""
                 Dim t3 As String = oDt(0)("answer").ToString.PadRight(t1Len, "0"c)
-                t1 = "".PadRight(t1Len, "0"c)
+                t1 = "1".PadRight(t1Len, "0"c)
                 If t3 = t1 Then
                     t2 = "1"
                 Else

@@ -128,7 +128,7 @@ Partial Public Class mo5
                     End If
                 End If
 
-                If (DSdat(ti)("par_answer3").ToString <> "" And DSdat(ti)("par_answer3") <> 0) Then
+                If (DSdat(ti)("par_answer3").ToString <> "" AndAlso DSdat(ti)("par_answer3") <> 0) Then
                     yjyjt = yjyjt + ("," & DSdat(ti)("par_answer3"))
                 End If
 
@@ -187,7 +187,7 @@ Partial Public Class mo5
 
                         DSdat(ti)("par_yesno") = 1
 
-                        If (DSdat(ti)("par_answer3").ToString <> "" And DSdat(ti)("par_answer3") <> 0) Then
+                        If (DSdat(ti)("par_answer3").ToString <> "" AndAlso DSdat(ti)("par_answer3") <> 0) Then
                             yjbyt = yjbyt + ("," & DSdat(ti)("par_answer3"))
                         End If
                     Else
@@ -218,7 +218,7 @@ Partial Public Class mo5
                         DSdat(ti)("par_yz") = DSdat(ti)("par_yz") + 1
 
                         DSdat(ti)("par_yesno") = 0
-                        If (DSdat(ti)("par_answer3").ToString <> "" And DSdat(ti)("par_answer3") <> 0) Then
+                        If (DSdat(ti)("par_answer3").ToString <> "" AndAlso DSdat(ti)("par_answer3") <> 0) Then
                             ' A wrong item's par_answer3 goes into both yjyj and yjcwt. Only yjcwt
                             ' is written back, through statement 17.
                             yjyj = yjyj + ("," & DSdat(ti)("par_answer3"))
@@ -256,7 +256,7 @@ Partial Public Class mo5
                             DSdat(ti)("par_tjgczt") = DSdat(ti)("par_tjgczt") + 1
                             DSdat(ti)("par_timequestion") = Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740))
 
-                            If Not DSdat(ti)("par_answer3").ToString = "" And DSdat(ti)("par_answer3") <> 0 Then
+                            If Not DSdat(ti)("par_answer3").ToString = "" AndAlso DSdat(ti)("par_answer3") <> 0 Then
                                 yjyj20 = yjyj20 + ("," & DSdat(ti)("par_answer3"))
                             End If
 
