@@ -224,7 +224,7 @@ Public Class Mo5Tests
                    f.Button16.PerformClick()
                    Assert.True(f.GroupBox9.Visible)
                    Assert.Same(f.GroupBox9, f.GetChildAtPoint(f.GroupBox9.Location + New Size(f.Button19.Left + 5, f.Button19.Top + 5), GetChildAtPointSkip.Invisible))
-                   Assert.Equal(FontFamily.Families.Length - 1, f.ComboBox1.Items.Count)
+                   Assert.Equal(FontFamily.Families.Length, f.ComboBox1.Items.Count)
                    f.TrackBar1.Value = 9
                    f.Button18.PerformClick()
                    Assert.Equal(18.0F, f.Label9.Font.Size)
@@ -273,14 +273,21 @@ Public Class Mo5Tests
                    f.Button20.PerformClick()
                End Sub)
         Assert.Equal("文件不存在", Ui.Seen.Last())
-        File.WriteAllText(dir & "mo.html", "<div style=""font-size:14px;margin:5px"" id=""main"">x", Text.Encoding.Default)
+        ' The page's tags keep their place and take the colours, the size and the font.
+        Dim stem = "font style=""background-color: transparent;font-size: 2.15px;font-family: '{0}'"" size=""+1"" face=""{0}"" id=""stem""><center>"
+        File.WriteAllText(dir & "mo.html", "<div style=""padding: 5px"" align=""center"" id=""title"">t<div style=""font-size:14px;margin:5px"" id=""main"">x<font color=""red"" size=""+1"" id=""stem""><B><center>y<" & String.Format(stem, "宋体"), Text.Encoding.Default)
+        Dim ff = FontFamily.Families(0).Name
         Try
             Ui.Run(Sub()
                        f.Button16.BackColor = Color.FromArgb(1, 2, 3)
+                       f.Button17.BackColor = Color.FromArgb(4, 5, 6)
+                       f.TrackBar1.Value = 9
+                       f.ComboBox1.Items.Add(ff)
+                       f.ComboBox1.SelectedIndex = 0
                        f.Button20.PerformClick()
                        Assert.False(f.GroupBox9.Visible)
                    End Sub)
-            Assert.Contains("id=""main"">1,2,3;x", File.ReadAllText(dir & "mo_user.html", Text.Encoding.Default))
+            Assert.Equal("<div style=""padding: 5px;background-color:rgb(4,5,6)"" align=""center"" id=""title"">t<div style=""font-size:14px;margin:5px;color:rgb(1,2,3)"" id=""main"">x<font color=""red"" size=""+1"" style=""font-size:18px"" id=""stem""><B><center>y<" & String.Format(stem, ff), File.ReadAllText(dir & "mo_user.html", Text.Encoding.Default))
         Finally
             File.Delete(dir & "mo.html")
             File.Delete(dir & "mo_user.html")

@@ -21,7 +21,7 @@ Partial Public Class mo5
             users = " and users like '%" & yuantiid.Text
         End If
         If onlyid = "" Then
-            orderby = "order by where(nianji='"&Now.ToString("yyyy")&"',0,1) desc, nianji desc,users desc,case FROM_BASE64(format) when 65001 then 1 else 0 end desc"
+            orderby = "order by case when nianji='"&Now.ToString("yyyy")&"' then 0 else 1 end desc, nianji desc,users desc,case FROM_BASE64(format) when 65001 then 1 else 0 end desc"
             sql501 = String.Format(clsDll.GetSqlMo5(34), Now.ToString("yyyy"), tiid.Text)
             acc0.add(sql501)
         End If
@@ -61,7 +61,7 @@ Partial Public Class mo5
                     If downquanxian = 1 Then
                         Dim txt2 As String = mk1.downhtml(cloudhost & "autointernet/down_daan.aspx?id=" & zhanghao & "&xuexiao=" & tiid.Text)
                         If InStr(txt2, "|") Then
-                            Dim daanstr() As String = txt2.Split("|"c)
+                            Dim daanstr() As String = txt2.Replace("'", "''").Split("|"c)
                             sql501 = String.Format(clsDll.GetSqlMo5(38), daanstr(1), daanstr(2), daanstr(0), daanstr(3), daanstr(4), daanstr(5), daanstr(6), daanstr(7), daanstr(8), daanstr(9), daanstr(10), daanstr(11), daanstr(12), tiid.Text)
                             acc0.add(sql501)
                             daan()
@@ -102,6 +102,7 @@ Partial Public Class mo5
                 End If
             End If
         Catch ex as Exception
+            MsgBoxEx.ShowWarning(ex)
         End Try
     End Sub
 
@@ -172,7 +173,7 @@ Partial Public Class mo5
         GroupBox9.Visible=true
         ComboBox1.Items.Clear
         Dim i As Integer
-        for i = 1 To FontFamily.Families.Length - 1
+        for i = 0 To FontFamily.Families.Length - 1
             Dim fontfam As String = FontFamily.Families(FontFamily.Families.Length - 1 - i).Name
             ComboBox1.Items.Add(fontfam)
         next
@@ -216,13 +217,13 @@ Partial Public Class mo5
     Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If file.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "mo.html") Then
             Dim txt As String = file.ReadAllText(System.AppDomain.CurrentDomain.BaseDirectory & "mo.html", system.Text.Encoding.Default)
-            txt = txt.Replace("<div style=""font-size:14px;margin:5px"" id=""main"">" ,"<div style=""font-size:14px;margin:5px"" id=""main"">" & Button16.BackColor.R & "," & Button16.BackColor.G &"," & Button16.BackColor.B & ";")
-            txt = txt.Replace("<div style=""padding: 5px"" align=""center"" id=""title"">" ,"<div style=""font-size:14px;margin:5px"" id=""main"">" & Button17.BackColor.R & "," & Button17.BackColor.G &"," & Button17.BackColor.B & ";")
-            txt = txt.Replace("<font color=""red"" size=""+1"" id=""stem""><B><center>" ,CStr(TrackBar1.Value * 2))
+            txt = txt.Replace("<div style=""font-size:14px;margin:5px"" id=""main"">" ,"<div style=""font-size:14px;margin:5px;color:rgb(" & Button16.BackColor.R & "," & Button16.BackColor.G &"," & Button16.BackColor.B & ")"" id=""main"">")
+            txt = txt.Replace("<div style=""padding: 5px"" align=""center"" id=""title"">" ,"<div style=""padding: 5px;background-color:rgb(" & Button17.BackColor.R & "," & Button17.BackColor.G &"," & Button17.BackColor.B & ")"" align=""center"" id=""title"">")
+            txt = txt.Replace("<font color=""red"" size=""+1"" id=""stem""><B><center>" ,"<font color=""red"" size=""+1"" style=""font-size:" & TrackBar1.Value * 2 & "px"" id=""stem""><B><center>")
             If ComboBox1.Text <> "" Then
-                txt = txt.Replace("font style=""background-color: transparent;font-size: 2.15px;font-family: '宋体'"" size=""+1"" face=""宋体"" id=""stem""><center>" ,ComboBox1.Text)
+                txt = txt.Replace("font style=""background-color: transparent;font-size: 2.15px;font-family: '宋体'"" size=""+1"" face=""宋体"" id=""stem""><center>" ,"font style=""background-color: transparent;font-size: 2.15px;font-family: '" & ComboBox1.Text & "'"" size=""+1"" face=""" & ComboBox1.Text & """ id=""stem""><center>")
             Else
-                txt = txt.Replace("font style=""background-color: transparent;font-size: 2.15px;font-family: '宋体'"" size=""+1"" face=""宋体"" id=""stem""><center>" ,"宋体")
+                txt = txt.Replace("font style=""background-color: transparent;font-size: 2.15px;font-family: '宋体'"" size=""+1"" face=""宋体"" id=""stem""><center>" ,"font style=""background-color: transparent;font-size: 2.15px;font-family: '宋体'"" size=""+1"" face=""宋体"" id=""stem""><center>")
             End If
             file.WriteAllText(System.AppDomain.CurrentDomain.BaseDirectory & "mo_user.html", txt)
             daan()
@@ -273,7 +274,7 @@ Partial Public Class mo5
                     aniwser += WebBrowser1.Document.GetElementsByTagName("doc")(i).GetAttribute("value") & "|"
                 Next
                 Dim score As decimal = mk1.panti(dv(0)("namespace").ToString, aniwser, dv(0)("nandu"), dv(0)("voteid"))
-                sql501 = String.Format(clsDll.GetSqlMo5(43), aniwser, score, tiid.Text)
+                sql501 = String.Format(clsDll.GetSqlMo5(43), aniwser.Replace("'", "''"), score, tiid.Text)
                 acc0.add(sql501)
                 If tsDWEnd = 1 Then
                     daan()
