@@ -92,7 +92,7 @@ Partial Public Class mo5
         Button9 = Put(New Button, "Button9", Me, 888, 92, 96, 28)
         CheckBox1 = Put(New CheckBox, "CheckBox1", Me, 784, 124, 200, 24)
         Button11 = Put(New Button, "Button11", Me, 784, 152, 96, 28, "全屏阅读")
-        Button16 = Put(New Button, "Button16", Me, 888, 152, 96, 28)
+        Button16 = Put(New Button With {.BackColor = SystemColors.ControlText, .ForeColor = SystemColors.Control}, "Button16", Me, 888, 152, 96, 28)
         Button10 = Put(New Button, "Button10", Me, 784, 184, 96, 28)
         Button3 = Put(New Button, "Button3", Me, 888, 184, 96, 28)
         Button13 = Put(New Button, "Button13", Me, 784, 216, 96, 28)
