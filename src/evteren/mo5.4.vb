@@ -109,7 +109,7 @@ Partial Public Class mo5
                 Label5.Text += 1
                 ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
                 白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
-                sTime = String.Format(clsDll.GetSqlMo5(9), TextBox3.Text.Replace(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4658), ""), ids.Text)
+                sTime = String.Format(clsDll.GetSqlMo5(9), TextBox3.Text.Replace(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4658), "").Replace("'", "''"), ids.Text)
                 db.add(sTime)
                 If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.sGOIwrQeP9 = 1 Then
                     daan()
