@@ -198,20 +198,15 @@ Public Class MainTests
             l.Stop()
         End Try
         l = Serve("1" & New String("t"c, 20), got)
-        ' The tip window runs on the main window's thread, not the worker's.
-        Dim onMain As New List(Of Boolean)
-        Dim watch As Windows.Forms.Timer = Ui.Run(Function() New Windows.Forms.Timer With {.Interval = 1})
-        AddHandler watch.Tick, Sub() onMain.AddRange(Application.OpenForms.OfType(Of frmTips2)().Select(Function(t) Not t.InvokeRequired))
+        Ui.OffThread = 0
         Try
-            Ui.Run(Sub() watch.Start())
             Ui.Run(Sub() main.BackgroundWorker4.RunWorkerAsync())
             WaitIdle(main.BackgroundWorker4)
             Assert.Equal(1, ds.PRDBZKD.tipsShown)
             Assert.Equal({"frmTips2"}, Ui.Seen)
-            Assert.NotEmpty(onMain)
-            Assert.DoesNotContain(False, onMain)
+            ' The tip window was opened on the main window's thread, not the worker's.
+            Assert.Equal(0, Ui.OffThread)
         Finally
-            Ui.Run(Sub() watch.Dispose())
             l.Stop()
         End Try
     End Sub

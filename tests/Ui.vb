@@ -11,6 +11,8 @@ Public Module Ui
     Public Answer As DialogResult = DialogResult.Yes
     ''' <summary>What the modal windows said, in order: a MsgBoxEx's text, else the window's type.</summary>
     Public ReadOnly Seen As New List(Of String)
+    ''' <summary>How many of them were opened on another thread than this one.</summary>
+    Public OffThread As Integer
 
     Private Sub Start()
         If host IsNot Nothing Then Return
@@ -34,6 +36,7 @@ Public Module Ui
             If f.Modal AndAlso f.Visible Then
                 Dim box = TryCast(f, MsgBoxEx)
                 Seen.Add(If(box IsNot Nothing, box.Message.Text, f.GetType().Name))
+                If f.InvokeRequired Then OffThread += 1
                 f.DialogResult = Answer
             End If
         Next
