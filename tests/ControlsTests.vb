@@ -40,7 +40,10 @@ Public Class ControlsTests
                    Assert.True(box.PictureBox.Width <= box.ClientSize.Width AndAlso box.PictureBox.Height <= box.ClientSize.Height)
                    Dim menu = box.ContextMenuStrip
                    Assert.NotNull(menu)
-                   Assert.Equal(CInt(Math.Min(box.ClientSize.Width / 1600, box.ClientSize.Height / 1200) * 100), CInt(menu.Items("FullDisplayMenuItem").Tag))
+                   Dim fit As Integer = CInt(Math.Min(box.ClientSize.Width / 1600, box.ClientSize.Height / 1200) * 100)
+                   Assert.Equal(fit, CInt(menu.Items("FullDisplayMenuItem").Tag))
+                   ' After the fit and actual rates come the tens above the fit rate.
+                   Assert.Equal((fit \ 10 + 1) * 10, CInt(menu.Items(2).Tag))
                    DirectCast(menu.Items("60"), ToolStripMenuItem).PerformClick()
                    Assert.Equal(960, box.PictureBox.Width)
                    Assert.True(DirectCast(menu.Items("60"), ToolStripMenuItem).Checked)
@@ -48,8 +51,9 @@ Public Class ControlsTests
                    Assert.Equal(64, rates.Last())
                    Assert.Equal(1024, box.PictureBox.Width)
                    ' The wheel zooms by 4 within 30..500.
-                   DirectCast(menu.Items("10"), ToolStripMenuItem).PerformClick()
-                   Raise(box.PictureBox, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 10, 10, -120))
+                   For i As Integer = 1 To 10
+                       Raise(box.PictureBox, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 10, 10, -120))
+                   Next
                    Assert.Equal(30, rates.Last())
                    For i As Integer = 1 To 120
                        Raise(box.PictureBox, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 10, 10, 120))
@@ -89,7 +93,13 @@ Public Class ControlsTests
                    Dim box = ShowPicture(PictureFile(100, 80))
                    Assert.Null(box.ContextMenuStrip)
                    Assert.Equal(New Size(100, 80), box.PictureBox.Size)
-                   frmImgView.Close()
+                   ' The picture shown, given again, stays shown (a disposed one throws when painted).
+                   box.Image = box.Image
+                   Try
+                       box.PictureBox.Refresh()
+                   Finally
+                       frmImgView.Close()
+                   End Try
                End Sub)
     End Sub
 
@@ -141,6 +151,10 @@ Public Class ControlsTests
         Ui.Run(Sub() ShareApi.SetHotKey("Ctrl+F13"))
         Assert.Equal({"快捷键设置成功！", "快捷键已经注册,请更换快捷键 !", "请设置1~9或A-Z+F1~F12的快捷键!"}, Ui.Seen.ToArray())
         Assert.Equal("", ShareApi.ReadIni("shortkey", "temp"))
+        ' A digit key, as the message allows.
+        Ui.Run(Sub() ShareApi.SetHotKey("Ctrl+Alt+5"))
+        Assert.Equal("快捷键设置成功！", Ui.Seen.Last())
+        Assert.Equal("Ctrl+Alt+5", ShareApi.ReadIni("shortkey", "temp"))
     End Sub
 
     <Fact>
@@ -176,9 +190,14 @@ Public Class ControlsTests
         ' No IE version here (-1), so the first run writes 8000.
         Assert.Equal(-1, Ui.Run(Function() ShareApi.GetIEVersion()))
         Assert.Equal(8000, Ui.Run(Function() ShareApi.GetBrowserEmulation()))
+        ' Written to this process's own registry view (64-bit here), where it reads the setting.
+        Dim key As String = "SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION"
+        Dim exe As String = IO.Path.GetFileName(Process.GetCurrentProcess.MainModule.FileName)
+        Assert.Equal(8000, Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key).GetValue(exe))
         Assert.True(ShareApi.SetBrowserEmulation(11000, False))
         Ui.Run(Sub() ShareApi.InitBrowserEmulation())
         Assert.Equal(11000, Ui.Run(Function() ShareApi.GetBrowserEmulation()))
+        Assert.Equal(11000, Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key).GetValue(exe))
     End Sub
 
     <Fact>

@@ -7,6 +7,9 @@ Partial Class FullPictureBox
   'のクリーンアップを実行します。
   Protected Overrides Sub Dispose(ByVal disposing As Boolean)
     If disposing Then
+      If Not (components Is Nothing) Then
+        components.Dispose()
+      End If
       If Not (pictureBox_Renamed Is Nothing) Then
         pictureBox_Renamed.Dispose()
         pictureBox_Renamed = Nothing

@@ -52,10 +52,10 @@ Friend Class FullPictureBox
       Return pictureBox_Renamed.Image
     End Get
     Set(value As Image)
-      ' The old image is disposed before it is replaced. Callers that keep using an image
-      ' elsewhere must set DisposeImagePictureBox to False.
+      ' The old image is disposed before it is replaced, unless it is the one given again. Callers
+      ' that keep using an image elsewhere must set DisposeImagePictureBox to False.
       If Not pictureBox_Renamed.Image Is Nothing Then
-        If DisposeImagePictureBox Then
+        If DisposeImagePictureBox AndAlso Not pictureBox_Renamed.Image Is value Then
           pictureBox_Renamed.Image.Dispose()
         End If
       End If
@@ -226,7 +226,7 @@ Friend Class FullPictureBox
       actualItem.Name = "ActualDisplayMenuItem"
       actualItem.Text = "" & actualRate & ""
       ContextMenuStrip_Renamed.Items.Add(actualItem)
-      For rate As Integer = fullRate \ 100 + 10 To 100 Step 10
+      For rate As Integer = (fullRate \ 10) * 10 + 10 To 100 Step 10
         Dim item As ToolStripMenuItem = CreateZoomMenuItem(rate)
         ContextMenuStrip_Renamed.Items.Add(item)
       Next

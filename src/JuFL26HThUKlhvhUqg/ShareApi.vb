@@ -52,8 +52,8 @@ Partial Module ShareApi
     Public Declare Function BringWindowToTop Lib "user32" (ByVal hwnd As IntPtr) As Integer '将某一窗口提到其它窗口的上面
     Public Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef lpSFlags As Integer, ByVal dwReserved As Integer) As Boolean '是否已连网
     Public Declare Auto Function FindWindowExInt Lib "user32" Alias "FindWindowEx" (ByVal hwnd1 As Integer, ByVal hwnd2 As Integer, ByVal lpsz1 As String, ByVal lpsz2 As String) As Integer '查找窗口句柄
-    Public Declare Auto Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer '返回窗口标题
-    Public Declare Auto Function SetWindowText Lib "user32" Alias "SetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String) As Integer '设置窗口标题
+    Public Declare Auto Function GetWindowText Lib "user32" Alias "GetWindowText" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer '返回窗口标题
+    Public Declare Auto Function SetWindowText Lib "user32" Alias "SetWindowText" (ByVal hwnd As Integer, ByVal lpString As String) As Integer '设置窗口标题
     Public Declare Auto Function SendMessageToHandle Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As IntPtr) As Integer '向窗口(包括父窗口及子窗口)发送消息 
     Public Declare Auto Function GetClientRect Lib "user32" Alias "GetClientRect" (ByVal hwnd As IntPtr, ByRef lpRect As ClientRect) As Integer '得到窗口区域坐标
     Public Declare Auto Function GetWindow Lib "user32" Alias "GetWindow" (ByVal hwnd As IntPtr, ByVal wCmd As UInt32) As IntPtr '获取指定窗口的句柄
@@ -322,6 +322,8 @@ Partial Module ShareApi
 
             With sProcess.StartInfo
                 .FileName = "ping.exe"
+                ' The host is one quoted argument: quotes and the backslashes before them are escaped.
+                .Arguments = """" & RegularExpressions.Regex.Replace(RegularExpressions.Regex.Replace(sPingURL, "(\\*)""", "$1$1\"""), "(\\+)$", "$1$1") & """"
                 .UseShellExecute = False
                 .RedirectStandardInput = True
                 .RedirectStandardOutput = True
@@ -379,12 +381,12 @@ Partial Module ShareApi
         Dim ieKey As RegistryKey
         Try
 
-            ' An IntPtr.Size of 4 means a 32-bit process; an 8-byte process writes under
-            ' Wow6432Node explicitly.
+            ' An IntPtr.Size of 4 means a 32-bit process, which Windows redirects to the 32-bit view;
+            ' an 8-byte process writes to its own 64-bit view, where it reads the setting.
             If IntPtr.Size = 4 Then
                 ieKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION")
             Else
-                ieKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Wow6432Node\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION")
+                ieKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION")
             End If
 
             '取得文件名字
@@ -446,7 +448,7 @@ Partial Module ShareApi
             If IntPtr.Size = 4 Then
                 ieKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION")
             Else
-                ieKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Wow6432Node\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION")
+                ieKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION")
             End If
 
             '取得文件名字
@@ -618,7 +620,7 @@ Partial Module ShareApi
 
             ' ShellExecute returns a value above 32 on success. A value of 32 or less is an error
             ' code and sends the link to the browser fallback.
-            If re.ToInt32 < 32 Then
+            If re.ToInt32 <= 32 Then
                 ret = False
             Else
                 Return
@@ -747,9 +749,9 @@ Partial Module ShareApi
             byCode = &H6F + CInt(kStr) 'F1-112  F2-113 类推
         End If
 
-        ' Accepted key codes run from 65 ("A") to 123 (F12). A rejected key also clears the saved
-        ' shortcut.
-        If Not (byCode >= Asc("A") And byCode <= &H7B) Then
+        ' Accepted key codes are 49 to 57 ("1" to "9") and 65 ("A") to 123 (F12). A rejected key
+        ' also clears the saved shortcut.
+        If Not (byCode >= Asc("1") And byCode <= Asc("9") Or byCode >= Asc("A") And byCode <= &H7B) Then
             MsgBoxEx.ShowWarning("请设置1~9或A-Z+F1~F12的快捷键!")
             WriteIni("shortkey", "temp", "")
             Return
@@ -760,7 +762,7 @@ Partial Module ShareApi
             ' messages for it are posted to that form.
             If Not RegisterHotKey(My.Forms.login.Handle, 273, byKey, byCode) Then
                 Dim nError As Integer
-                nError = GetLastError()
+                nError = Marshal.GetLastWin32Error()
                 ' 1409 is the Windows error for a hotkey that is already registered.
                 If nError = 1409 Then
                     MsgBoxEx.ShowWarning("快捷键已经注册,请更换快捷键 !")

@@ -3,6 +3,7 @@
  * maps the DLL names to it with Mono <dllmap> entries. Only the functions the jobs reach are here.
  * Strings arrive as UTF-8 (Mono's ANSI marshalling). */
 #include <ctype.h>
+#include <errno.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -14,7 +15,8 @@
 typedef int BOOL;
 static __thread int last_error = 0; /* per thread, as in Windows */
 
-/* kernel32: the error of the last call into this library that set one. */
+/* kernel32: the error of the last call into this library that set one. RegisterHotKey's failures
+ * also leave it in errno, where Mono keeps it for Marshal.GetLastWin32Error (SetLastError). */
 int GetLastError(void) { return last_error; }
 
 /* user32: scroll bars belong to the window system here; the call succeeds. */
@@ -51,12 +53,12 @@ BOOL RegisterHotKey(void *hwnd, int id, int mods, int vk)
     int i, free_slot = -1;
     for (i = 0; i < MAX_HOTKEYS; i++) {
         if (hotkeys[i].used && hotkeys[i].mods == mods && hotkeys[i].vk == vk) {
-            last_error = 1409;
+            errno = last_error = 1409;
             return 0;
         }
         if (!hotkeys[i].used && free_slot < 0) free_slot = i;
     }
-    if (free_slot < 0) { last_error = 8; return 0; }
+    if (free_slot < 0) { errno = last_error = 8; return 0; }
     hotkeys[free_slot].hwnd = hwnd; hotkeys[free_slot].id = id;
     hotkeys[free_slot].mods = mods; hotkeys[free_slot].vk = vk; hotkeys[free_slot].used = 1;
     last_error = 0;
