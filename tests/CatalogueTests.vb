@@ -1,5 +1,5 @@
 Imports System.Reflection
-Imports JuFL26HThUKlhvhUqg
+Imports Common
 
 ''' <summary>The catalogue zh1, the paper list mo2 and their dialogs.</summary>
 Public Class CatalogueTests

@@ -1,6 +1,6 @@
 Imports System.Reflection
 Imports HorizontalDragScrollClass
-Imports JuFL26HThUKlhvhUqg
+Imports Common
 
 ''' <summary>
 ''' The Win32 stand-in (stubs/win32), FullPictureBox in frmImgView, QRCodeUserControl,
@@ -116,7 +116,7 @@ Public Class ControlsTests
 
     <Fact>
     Public Sub HighResolutionTimerMeasuresASleep()
-        Dim t As New sSP27csHT0v1Pr26YU.HighResolutionTimer()
+        Dim t As New Common.HighResolutionTimer()
         t.Start()
         Threading.Thread.Sleep(250)
         t.Stop()

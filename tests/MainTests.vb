@@ -1,6 +1,6 @@
 Imports System.Reflection
 Imports System.ComponentModel
-Imports JuFL26HThUKlhvhUqg
+Imports Common
 
 ''' <summary>The start, sign-in, crash report and the main window's jobs.</summary>
 Public Class MainTests
@@ -110,7 +110,7 @@ Public Class MainTests
         Assert.Equal(g_UserID, MoGJ.UserId)
         Assert.Equal(g_UserID, ds.PRDBZKD.userId)
         Assert.Equal(-1, g_ngaofen)
-        Assert.Same(main, GJZ4ihpdRyxZk9uL1m.TxMIM4CRvy)
+        Assert.Same(main, ShareApi.MainForm)
 
         Ui.Run(Sub() main.Close())
         Assert.True(lg.IsDisposed)

@@ -1,3 +1,4 @@
+Imports Common
 Imports System.Reflection
 
 ''' <summary>
@@ -104,7 +105,7 @@ Public Class Mo4Tests
     <Fact>
     Public Sub Countdown_TimeUp_ShowsMsgAndHandsInWithoutAsking()
         ExamConfig.TimeLimitMode = 1
-        Dim marks As Integer = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk
+        Dim marks As Integer = MarkInfo.MarkTimes
         Ui.Run(Sub()
                    f.Label3.Text = "00:00:01"
                    f.Label6.Text = "5"
@@ -117,7 +118,7 @@ Public Class Mo4Tests
         Assert.True(f.GroupBox4.Visible)
         Mark()
         Assert.True(f.Panel10.Visible)
-        Assert.Equal(marks + 1, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk)
+        Assert.Equal(marks + 1, MarkInfo.MarkTimes)
     End Sub
 
     <Fact>
@@ -129,7 +130,7 @@ Public Class Mo4Tests
         Assert.Contains("#101010", Ui.Seen(0))
         Assert.False(f.GroupBox4.Visible)
         Ui.Answer = DialogResult.Yes
-        Dim marks As Integer = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk
+        Dim marks As Integer = MarkInfo.MarkTimes
         Click(f.Button9)
         Assert.True(f.GroupBox4.Visible)
         Assert.False(f.GroupBox1.Enabled)
@@ -137,7 +138,7 @@ Public Class Mo4Tests
         Assert.False(f.SubmitTimer.Enabled)
         Assert.False(f.Button7.Enabled)
         Assert.True(f.Panel10.Visible)
-        Assert.Equal(marks + 1, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk)
+        Assert.Equal(marks + 1, MarkInfo.MarkTimes)
     End Sub
 
     <Fact>
@@ -356,9 +357,9 @@ Public Class Mo4Tests
     Public Sub AnswerBox_LeavingRegistersTheArrowHotKeys_HandInFreesThem()
         Raise(f.TextBox1, "OnLeave", EventArgs.Empty)
         Dim h As IntPtr = IntPtr.Zero
-        Assert.False(JuFL26HThUKlhvhUqg.ShareApi.RegisterHotKey(h, 9, 0, Keys.Left))
+        Assert.False(ShareApi.RegisterHotKey(h, 9, 0, Keys.Left))
         Click(f.Button9)
-        Assert.True(JuFL26HThUKlhvhUqg.ShareApi.RegisterHotKey(h, 9, 0, Keys.Left))
-        JuFL26HThUKlhvhUqg.ShareApi.UnregisterHotKey(h, 9)
+        Assert.True(ShareApi.RegisterHotKey(h, 9, 0, Keys.Left))
+        ShareApi.UnregisterHotKey(h, 9)
     End Sub
 End Class

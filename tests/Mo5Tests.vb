@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports Common
 Imports Mono.Data.Sqlite
 
 ''' <summary>
@@ -161,12 +162,12 @@ Public Class Mo5Tests
         Ui.Run(Sub() Assert.Equal("3", f.ids.Text))
         Ui.Run(Sub() f.Button6.PerformClick())
         Ui.Run(Sub() Assert.Equal("2", f.ids.Text))
-        ' Button8 shows the answer instead of moving on while sGOIwrQeP9 is 1.
+        ' Button8 shows the answer instead of moving on while ShowAnswerMode is 1.
         Threading.Thread.Sleep(250)
-        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.sGOIwrQeP9 = 1
+        MarkInfo.ShowAnswerMode = 1
         Ui.Run(Sub() f.Button8.PerformClick())
         Ui.Run(Sub() Assert.Equal("2", f.ids.Text))
-        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.sGOIwrQeP9 = 0
+        MarkInfo.ShowAnswerMode = 0
         Ui.Run(Sub() f.Button8.PerformClick())
         Ui.Run(Sub() Assert.Equal("3", f.ids.Text))
         Ui.Run(Sub()
@@ -183,7 +184,7 @@ Public Class Mo5Tests
     <Fact>
     Public Sub HandingInAsksWhenQuestionsAreLeftThenMarksOnTheTimer()
         Dim f = OpenWithList()
-        Dim times = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk
+        Dim times = MarkInfo.MarkTimes
         ' No: nothing closes, but the hand-in still counts and runs statement 11.
         Ui.Answer = DialogResult.No
         Assert.IsType(Of SqliteException)(Fails(Sub() f.Button9.PerformClick()))
@@ -191,7 +192,7 @@ Public Class Mo5Tests
                    Assert.True(f.GroupBox1.Enabled)
                    Assert.False(f.p1.Enabled)
                End Sub)
-        Assert.Equal(times + 1, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk)
+        Assert.Equal(times + 1, MarkInfo.MarkTimes)
         Assert.Equal(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101010), Ui.Seen.Last())
         ' Yes: the answers close and the hand-in timer starts; its tick (run here, so that its
         ' error reaches the test) is StartMarking, which stops the timer, swaps the panels and
@@ -213,7 +214,7 @@ Public Class Mo5Tests
                    Assert.False(f.Panel17.Visible)
                    Assert.Same(f.GroupBox4, f.GetChildAtPoint(f.GroupBox4.Location + New Size(5, 5), GetChildAtPointSkip.Invisible))
                End Sub)
-        Assert.Equal(times + 3, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk)
+        Assert.Equal(times + 3, MarkInfo.MarkTimes)
         Close(f)
     End Sub
 

@@ -38,7 +38,7 @@ Partial Friend Class MyApplication
             Dim createdNew As Boolean = False
             ' Static keeps the mutex object referenced for the life of the process, so the named
             ' mutex stays in existence and any later copy gets createdNew = False.
-            Static instanceMutex As System.Threading.Mutex = New System.Threading.Mutex(True, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.A0aRXBc5sO, createdNew)
+            Static instanceMutex As System.Threading.Mutex = New System.Threading.Mutex(True, MarkInfo.MutexName, createdNew)
             If createdNew Then
                 ' Created with initial ownership, so ownership is released here while the handle
                 ' stays open; only the existence of the name is used as the marker.

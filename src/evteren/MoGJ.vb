@@ -1,4 +1,4 @@
-Imports JuFL26HThUKlhvhUqg
+Imports Common
 
 Namespace evteren
     ''' <summary>The paper list's (mo2) session values: the signed-in user, its web page, and the

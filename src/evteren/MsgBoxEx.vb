@@ -32,7 +32,7 @@ Namespace evteren
 
         ''' <summary>A message from a background thread opens on the main window's thread, as frmTips2 does.</summary>
         Private Shared Function Ask(ByVal text As String, ByVal title As String, ByVal yesNo As Boolean) As DialogResult
-            Dim owner As Form = JuFL26HThUKlhvhUqg.ShareApi.MainForm
+            Dim owner As Form = ShareApi.MainForm
             If owner IsNot Nothing AndAlso owner.IsHandleCreated AndAlso owner.InvokeRequired Then
                 Return CType(owner.Invoke(New Func(Of DialogResult)(Function() Ask(text, title, yesNo))), DialogResult)
             End If

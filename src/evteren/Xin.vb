@@ -9,7 +9,7 @@ Namespace evteren
 
         Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
             MyBase.OnFormClosed(e)
-            Dim main As frmMain = JuFL26HThUKlhvhUqg.ShareApi.MainForm
+            Dim main As frmMain = ShareApi.MainForm
             If main IsNot Nothing AndAlso Not main.IsDisposed Then main.Show()
         End Sub
     End Class

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports JuFL26HThUKlhvhUqg
+Imports Common
 
 Namespace evteren
     ''' <summary>

@@ -2,7 +2,7 @@ Namespace evteren.ds
     ''' <summary>The session's shared values used by the main window (its notices, paper list and tips).</summary>
     Public Module PRDBZKD
         Public alertReplay As Integer
-        Public bgwpp As String = JuFL26HThUKlhvhUqg.ShareApi.PzService.Url
+        Public bgwpp As String = ShareApi.PzService.Url
         Public cpacommend As Integer
         Public CSJB As Integer
         Public dvKaoshi As DataView
@@ -26,28 +26,28 @@ Namespace evteren.ds
 
         Public ReadOnly Property webService As evteren.pz.pz
             Get
-                Return JuFL26HThUKlhvhUqg.ShareApi.PzService
+                Return ShareApi.PzService
             End Get
         End Property
 
         Public ReadOnly Property webService2 As evteren.emf.emf
             Get
-                Return JuFL26HThUKlhvhUqg.ShareApi.EmfService
+                Return ShareApi.EmfService
             End Get
         End Property
 
         Public ReadOnly Property htmlLoader As frmMain
             Get
-                Return JuFL26HThUKlhvhUqg.ShareApi.MainForm
+                Return ShareApi.MainForm
             End Get
         End Property
 
         Public Sub OpenUrl(ByVal url As String)
-            JuFL26HThUKlhvhUqg.ShareApi.OpenLink(url)
+            ShareApi.OpenLink(url)
         End Sub
 
         Public Function lixid(ByVal section As String, ByVal key As String) As String
-            Return JuFL26HThUKlhvhUqg.ShareApi.ReadIni(section, key)
+            Return ShareApi.ReadIni(section, key)
         End Function
     End Module
 End Namespace

@@ -23,7 +23,7 @@ Namespace evteren
         ''' <summary>The notice service (ShareApi's PzService).</summary>
         Public ReadOnly Property client As evteren.pz.pz
             Get
-                Return JuFL26HThUKlhvhUqg.ShareApi.PzService
+                Return ShareApi.PzService
             End Get
         End Property
     End Module

@@ -20,7 +20,7 @@ Namespace evteren
         ''' where Mono's windowing and drawing run (two threads drawing at once crash it).
         ''' </summary>
         Public Shadows Function ShowDialog() As DialogResult
-            Dim owner As Form = JuFL26HThUKlhvhUqg.ShareApi.MainForm
+            Dim owner As Form = ShareApi.MainForm
             If owner IsNot Nothing AndAlso owner.InvokeRequired Then
                 Return CType(owner.Invoke(New Func(Of DialogResult)(AddressOf MyBase.ShowDialog)), DialogResult)
             End If

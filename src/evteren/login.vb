@@ -37,8 +37,8 @@ Partial Public Class login
         ds.PRDBZKD.userId = id
         mojuan.YongHuMa = name
         g_bStatInfoFromServer = 1
-        JuFL26HThUKlhvhUqg.ShareApi.MainForm = New frmMain
-        JuFL26HThUKlhvhUqg.ShareApi.MainForm.Show()
+        ShareApi.MainForm = New frmMain
+        ShareApi.MainForm.Show()
         Me.Hide()
     End Sub
 

@@ -1,4 +1,4 @@
-Imports JuFL26HThUKlhvhUqg
+Imports Common
 
 Namespace evteren
     Partial Public Class mo2

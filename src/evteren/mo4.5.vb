@@ -19,14 +19,14 @@ Partial Public Class mo4
         Panel10.Visible = True
         Dim fh1 As String = ""
         Dim fh2 As String = ""
-        ' This runs only for a positive CRAJt0Okid; zero or below skips it, as it skips the
+        ' This runs only for a positive TaskId; zero or below skips it, as it skips the
         ' matching statement after the loop.
-        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid > 0 Then
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(23), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
+        If MarkInfo.TaskId > 0 Then
+            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(23), MarkInfo.TaskId)
             ANrxVGBwyx.add(hAZx1IioTv)
         End If
-        ' FrpJYm85xk goes up by one on every submit, before any grading.
-        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk + 1
+        ' MarkTimes goes up by one on every submit, before any grading.
+        MarkInfo.MarkTimes = MarkInfo.MarkTimes + 1
         ANrxVGBwyx.add(clsDll.GetSqlMo4(24))
         Dim mydss As New System.Data.DataView(ANrxVGBwyx.DsData(clsDll.GetSqlMo4(25)))
         Dim mydss1 As New System.Data.DataView(ANrxVGBwyx.DsData(clsDll.GetSqlMo4(26)))
@@ -59,7 +59,7 @@ Partial Public Class mo4
         c1.ColumnName = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)
         c1.DefaultValue = 0
         mydss2.Table.DataSet.Tables(0).Columns.Add(c1)
-        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.lyFJxdpVtH = 1
+        MarkInfo.MarkState = 1
         Button9.Enabled = False
         CheckBox1.Enabled = False
         ListView1.Items.Clear()
@@ -128,10 +128,10 @@ Partial Public Class mo4
             If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" And Not (Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString) = 0) Then
                 tmps3 = tmps3 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
             End If
-            ' 101046 rises for every answered row. 19304 rises only when sGOIwrQeP9 is 0, and the
+            ' 101046 rises for every answered row. 19304 rises only when ShowAnswerMode is 0, and the
             ' wrong-answer pair 65716 and 19322 below follows the same rule.
             Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101046)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101046)).ToString) + 1
-            If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.sGOIwrQeP9 = 0 Then
+            If MarkInfo.ShowAnswerMode = 0 Then
                 Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19304)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19304)).ToString) + 1
             End If
             ' Rows whose type in 3994 is above 10 are not scored here. Their points go to c21 and
@@ -145,17 +145,17 @@ Partial Public Class mo4
                 GoTo ALW0
             End If
             c11 = c11 + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
-            ' The type is mapped before scoring: 5 becomes 4, and 2 or 5 become 6 when U9mIrUjiQb
+            ' The type is mapped before scoring: 5 becomes 4, and 2 or 5 become 6 when MultiScoreMode
             ' is 1; other types pass through unchanged. Convert.ToInt32 throws on non-integer text
             ' such as 3.5, which the Val test above lets through.
             fff = Convert.ToInt32(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString)
             If fff = 5 Then
                 fff = 4
             End If
-            If Convert.ToInt32(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) = 2 And JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.U9mIrUjiQb = 1 Then
+            If Convert.ToInt32(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) = 2 And MarkInfo.MultiScoreMode = 1 Then
                 fff = 6
             End If
-            If Convert.ToInt32(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) = 5 And JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.U9mIrUjiQb = 1 Then
+            If Convert.ToInt32(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) = 5 And MarkInfo.MultiScoreMode = 1 Then
                 fff = 6
             End If
             scor = euux7axgCb.panti(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3954)).ToString, Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65770)).ToString, CDec(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)).ToString), fff)
@@ -216,7 +216,7 @@ Partial Public Class mo4
                 fh1 = fh1 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3834)).ToString
                 ListView1.Items.Item(i).BackColor = System.Drawing.Color.Red
                 Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65716)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65716)).ToString) + 1
-                If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.sGOIwrQeP9 = 0 Then
+                If MarkInfo.ShowAnswerMode = 0 Then
                     Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19322)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19322)).ToString) + 1
                 End If
                 Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101060)) = 0
@@ -228,7 +228,7 @@ Partial Public Class mo4
                 End If
             End If
 ALW0:
-            If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.v9xIo0Ndkh = 1 Then
+            If MarkInfo.AllowOvertime = 1 Then
                 If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)).ToString <> "" Then
                     Dim j As Integer = 0
                     Dim j1 As Integer = 0
@@ -298,8 +298,8 @@ ALW1:
             pf2.Text = ANrxVGBwyx.delZero(cc) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(91804)
             Label14.Text = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101132)
         End If
-        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid > 0 Then
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(31), cc, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
+        If MarkInfo.TaskId > 0 Then
+            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(31), cc, MarkInfo.TaskId)
             ANrxVGBwyx.add(hAZx1IioTv)
         End If
         pf4.Text = ANrxVGBwyx.delZero(rcfz) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(91804)
@@ -310,16 +310,16 @@ ALW1:
             ' here; in that case the label is left unchanged.
             Label25.Text = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101144) & Convert.ToInt32(rcfz / c11 * 100) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101158)
         End If
-        ' Both calls need at least one scored answer. ksfs also needs a nonempty e3bJ2k4x43,
-        ' jDaJnGqbpW equal to 1 and a nonzero CRAJt0Okid.
+        ' Both calls need at least one scored answer. ksfs also needs a nonempty UserCode,
+        ' DispatchMode equal to 1 and a nonzero TaskId.
         If c11 > 0 Then
             login.yc(fh1, fh2)
-            If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.e3bJ2k4x43 <> "" And JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.jDaJnGqbpW = 1 And JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid <> 0 Then
-                login.ksfs(c11, rcfz, Label3.Text, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.e3bJ2k4x43, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bFmJTh8Tx5)
+            If MarkInfo.UserCode <> "" And MarkInfo.DispatchMode = 1 And MarkInfo.TaskId <> 0 Then
+                login.ksfs(c11, rcfz, Label3.Text, MarkInfo.UserCode, MarkInfo.TaskId, MarkInfo.GroupId)
             End If
         End If
-        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bQDIVg6LuT <> "" Then
-            pf6.Text = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bQDIVg6LuT & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(91796)
+        If MarkInfo.ScoreText <> "" Then
+            pf6.Text = MarkInfo.ScoreText & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(91796)
         Else
             pf6.Text = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101166)
         End If
@@ -397,32 +397,32 @@ ALW1:
         Panel17.Visible = True
         ClockTimer.Enabled = False
         testjuantongji3(True)
-        ' gosRqZp73s is cleared once its statement is queued, so the statement runs only once each
+        ' ResetFlag is cleared once its statement is queued, so the statement runs only once each
         ' time the flag is set.
-        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.gosRqZp73s = 1 Then
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(32), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
+        If MarkInfo.ResetFlag = 1 Then
+            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(32), MarkInfo.TaskId)
             ANrxVGBwyx.add(hAZx1IioTv)
-            JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.gosRqZp73s = 0
+            MarkInfo.ResetFlag = 0
         End If
         ' With anFxT0dOYk equal to 1, this form opens no2 and lets it paint through DoEvents. It
-        ' then hides the shared TxMIM4CRvy form if that form still exists, and disposes itself.
+        ' then hides the main window if that form still exists, and disposes itself.
         ' Otherwise the form stays open on the results.
         If anFxT0dOYk = 1 Then
             ANrxVGBwyx.add(clsDll.GetSqlMo4(33))
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(34), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.yFdIKElMx0)
+            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(34), MarkInfo.NextId)
             ANrxVGBwyx.add(hAZx1IioTv)
             Dim toF As New no2
             toF.Show()
             My.Application.DoEvents()
-            If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.TxMIM4CRvy.IsDisposed = False Then
-                JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.TxMIM4CRvy.LoadWebHtml(False)
-                JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.TxMIM4CRvy.Hide()
+            If ShareApi.MainForm.IsDisposed = False Then
+                ShareApi.MainForm.LoadWebHtml(False)
+                ShareApi.MainForm.Hide()
             End If
             MyBase.Dispose()
         Else
-            If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.TxMIM4CRvy.IsDisposed = False Then
-                JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.TxMIM4CRvy.LoadWebHtml(False)
-                JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.TxMIM4CRvy.Hide()
+            If ShareApi.MainForm.IsDisposed = False Then
+                ShareApi.MainForm.LoadWebHtml(False)
+                ShareApi.MainForm.Hide()
             End If
             My.Application.DoEvents()
         End If

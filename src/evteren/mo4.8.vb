@@ -117,13 +117,13 @@ Partial Public Class mo4
 
     ''' <summary>Hot keys while the exam window has them: Left is the previous question, Right the next.</summary>
     Private Sub zhucerejian()
-        JuFL26HThUKlhvhUqg.ShareApi.RegisterHotKey(Handle, 1, 0, Keys.Left)
-        JuFL26HThUKlhvhUqg.ShareApi.RegisterHotKey(Handle, 2, 0, Keys.Right)
+        ShareApi.RegisterHotKey(Handle, 1, 0, Keys.Left)
+        ShareApi.RegisterHotKey(Handle, 2, 0, Keys.Right)
     End Sub
 
     Private Sub shanchurejian()
-        JuFL26HThUKlhvhUqg.ShareApi.UnregisterHotKey(Handle, 1)
-        JuFL26HThUKlhvhUqg.ShareApi.UnregisterHotKey(Handle, 2)
+        ShareApi.UnregisterHotKey(Handle, 1)
+        ShareApi.UnregisterHotKey(Handle, 2)
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As Message)

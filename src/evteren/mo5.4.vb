@@ -90,7 +90,7 @@ Partial Public Class mo5
     End Sub
 
     Private Sub Button8_Click(ByVal b As System.Object, ByVal c As System.EventArgs)
-        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.sGOIwrQeP9 = 1 Then
+        If MarkInfo.ShowAnswerMode = 1 Then
             daan()
         Else
             Button7_Click(Nothing, Nothing)
@@ -111,7 +111,7 @@ Partial Public Class mo5
                 白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 sTime = String.Format(clsDll.GetSqlMo5(9), TextBox3.Text.Replace(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4658), "").Replace("'", "''"), ids.Text)
                 db.add(sTime)
-                If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.sGOIwrQeP9 = 1 Then
+                If MarkInfo.ShowAnswerMode = 1 Then
                     daan()
                 Else
                     Button7_Click(Nothing, Nothing)
@@ -135,8 +135,8 @@ Partial Public Class mo5
     Private Sub Button9_Click(ByVal b As System.Object, ByVal c As System.EventArgs) Handles Button9.Click
         If CInt(Label5.Text) < CInt(Label6.Text) Then
 
-            JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.Ak0J1mxP17 = MsgBoxEx.ShowYesNo(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101010))
-            If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.Ak0J1mxP17 = 1 Then
+            MarkInfo.ConfirmReply = MsgBoxEx.ShowYesNo(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101010))
+            If MarkInfo.ConfirmReply = 1 Then
                 GroupBox1.Enabled = False
                 GroupBox2.Enabled = False
                 GroupBox3.Enabled = False
@@ -152,7 +152,7 @@ Partial Public Class mo5
             shanchurejian()
             EhroCf7QoDY().Enabled = True
         End If
-        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk += 1
+        MarkInfo.MarkTimes += 1
         db.add(clsDll.GetSqlMo5(11))
     End Sub
 

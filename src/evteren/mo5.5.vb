@@ -15,11 +15,11 @@ Partial Public Class mo5
         Dim yjyj As String = ""
         Dim yjby As String = ""
 
-        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid > 0 Then
-            sqlstr = String.Format(clsDll.GetSqlMo5(12), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
+        If MarkInfo.TaskId > 0 Then
+            sqlstr = String.Format(clsDll.GetSqlMo5(12), MarkInfo.TaskId)
             db.add(sqlstr)
         End If
-        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.FrpJYm85xk + 1
+        MarkInfo.MarkTimes = MarkInfo.MarkTimes + 1
 
         db.add(clsDll.GetSqlMo5(11))
         Dim dvby As New DataView(db.DsData(clsDll.GetSqlMo5(13)))
@@ -55,7 +55,7 @@ Partial Public Class mo5
         column.DefaultValue = 0
         dvpan.Table.DataSet.Tables(0).Columns.Add(column)
 
-        JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.lyFJxdpVtH = 1
+        MarkInfo.MarkState = 1
         Button9.Enabled = False
         CheckBox1.Enabled = False
 
@@ -152,7 +152,7 @@ Partial Public Class mo5
                     ' MultiScoreMode is 1.
                     qk = DSdat(ti)("par_kind")
                     If (DSdat(ti)("par_kind") = 5) Then qk = 4
-                    If (DSdat(ti)("par_kind") = 2 And JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.U9mIrUjiQb = 1) Then qk = 6
+                    If (DSdat(ti)("par_kind") = 2 And MarkInfo.MultiScoreMode = 1) Then qk = 6
 
                     zrs = Grader.panti(DSdat(ti)("par_content"), DSdat(ti)("par_daanstu"), DSdat(ti)("par_total"), qk)
                     DSdat(ti)("df_rights") = zrs
@@ -230,7 +230,7 @@ Partial Public Class mo5
                 ' Each stage of par_tjgczt (0 to 3) has a grace period of 0, 1, 4 or 7 days after
                 ' par_timequestion. When it has passed, the stage advances and the timestamp
                 ' restarts from now. Stages of 4 or more never match.
-                If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.v9xIo0Ndkh = 1 Then '允许超时阅卷
+                If MarkInfo.AllowOvertime = 1 Then '允许超时阅卷
                     If Not DSdat(ti)("par_timequestion").ToString = "" Then
                         Dim cnt As Integer
                         For cnt = 0 To 1
@@ -291,8 +291,8 @@ Partial Public Class mo5
 
         End If
 
-        If (JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid > 0) Then
-            sqlstr = String.Format(clsDll.GetSqlMo5(19), fen, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
+        If (MarkInfo.TaskId > 0) Then
+            sqlstr = String.Format(clsDll.GetSqlMo5(19), fen, MarkInfo.TaskId)
             db.add(sqlstr)
         End If
         pf4.Text = db.delZero(fen3) & "题"
@@ -302,15 +302,15 @@ Partial Public Class mo5
             Label25.Text = "已阅卷" & Convert.ToInt32(fen3 / yjzf * 100) & "%"
         End If
         If yjzf > 0 Then
-            If Not JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.e3bJ2k4x43 = "" And JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.jDaJnGqbpW = 1 And Not JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid = 0 Then
+            If Not MarkInfo.UserCode = "" And MarkInfo.DispatchMode = 1 And Not MarkInfo.TaskId = 0 Then
                 ' The result is reported only with a user code, DispatchMode 1 and a non-zero
                 ' task.
-                login.ksfs(yjzf, fen3, Label3.Text, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.e3bJ2k4x43, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid, JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bFmJTh8Tx5)
+                login.ksfs(yjzf, fen3, Label3.Text, MarkInfo.UserCode, MarkInfo.TaskId, MarkInfo.GroupId)
             End If
         End If
 
-        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bQDIVg6LuT <> "" Then
-            pf6.Text = JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.bQDIVg6LuT + "分"
+        If MarkInfo.ScoreText <> "" Then
+            pf6.Text = MarkInfo.ScoreText + "分"
         Else
             pf6.Text = "未阅卷"
         End If
@@ -376,16 +376,16 @@ Partial Public Class mo5
         Button1.Enabled = True
         Panel17.Visible = True
         ' ResetFlag fires once and is cleared after its statement runs.
-        If JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.gosRqZp73s = 1 Then
-            sqlstr = String.Format(clsDll.GetSqlMo5(20), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.CRAJt0Okid)
+        If MarkInfo.ResetFlag = 1 Then
+            sqlstr = String.Format(clsDll.GetSqlMo5(20), MarkInfo.TaskId)
             db.add(sqlstr)
-            JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.gosRqZp73s = 0
+            MarkInfo.ResetFlag = 0
         End If
 
         ' Dispose comes last because the statements above still use the form's state.
         If autoNext = 1 Then
             db.add(clsDll.GetSqlMo5(21))
-            sqlstr = String.Format(clsDll.GetSqlMo5(22), JuFL26HThUKlhvhUqg.GJZ4ihpdRyxZk9uL1m.yFdIKElMx0)
+            sqlstr = String.Format(clsDll.GetSqlMo5(22), MarkInfo.NextId)
             db.add(sqlstr)
             Dim udi As New no2
             udi.Show()

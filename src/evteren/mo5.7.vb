@@ -85,8 +85,8 @@ Partial Public Class mo5
 
     ''' <summary>Removes the exam forms' hot keys (1 previous, 2 next question; Panel8 shows them) from this window before marking.</summary>
     Private Sub shanchurejian()
-        JuFL26HThUKlhvhUqg.ShareApi.UnregisterHotKey(Handle, 1)
-        JuFL26HThUKlhvhUqg.ShareApi.UnregisterHotKey(Handle, 2)
+        ShareApi.UnregisterHotKey(Handle, 1)
+        ShareApi.UnregisterHotKey(Handle, 2)
     End Sub
 
     ''' <summary>A user's display name, as the platform gives it.</summary>

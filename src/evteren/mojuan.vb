@@ -10,7 +10,7 @@ Namespace evteren
         ''' <summary>The question-bank service: ShareApi's PzService proxy.</summary>
         Public ReadOnly Property TiKuFuWu As evteren.pz.pz
             Get
-                Return JuFL26HThUKlhvhUqg.ShareApi.PzService
+                Return ShareApi.PzService
             End Get
         End Property
     End Module

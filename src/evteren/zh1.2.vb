@@ -2,7 +2,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
 Imports ADOX
-Imports JuFL26HThUKlhvhUqg
+Imports Common
 
 
 Namespace evteren

@@ -1,4 +1,4 @@
-Namespace sSP27csHT0v1Pr26YU
+Namespace Common
 Friend Class HighResolutionTimer
     Private startTime As Long
     Private endTime As Long

@@ -1,4 +1,4 @@
-Namespace gCjClry15AoRAjRnUm
+Namespace Common
 Friend Class DelegateBinder
     Friend Delegate Sub ProxyDelegate(ByVal o As Object)
     Friend Shared myModule As System.Reflection.Module

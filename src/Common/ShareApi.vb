@@ -6,7 +6,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Text
 Imports evteren
-Namespace JuFL26HThUKlhvhUqg
+Namespace Common
 Partial Module ShareApi
 
 #Region "Recognize and Close Process"
@@ -77,7 +77,7 @@ Partial Module ShareApi
     Public Declare Function GetLastError Lib "kernel32" () As Integer
 
     <DllImport("user32.dll", EntryPoint:="SendMessageTimeout", SetLastError:=True)>
-    Public Function SendMessageTimeout(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal Lparam As IntPtr, ByVal fuflags As o6Rs6Rr3tBP0BBAl45, ByVal utimeout As Integer, ByRef lpdwResult As IntPtr) As IntPtr
+    Public Function SendMessageTimeout(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal Lparam As IntPtr, ByVal fuflags As SendMessageTimeoutFlags, ByVal utimeout As Integer, ByRef lpdwResult As IntPtr) As IntPtr
     End Function
 
     Public Declare Function OpenProcess Lib "kernel32.dll" Alias "OpenProcess" (ByVal dwDesiredAccess As UInteger, ByVal bInheritHandle As Boolean, ByVal dwProcessId As Integer) As Integer
@@ -1053,7 +1053,7 @@ Partial Module ShareApi
 #End Region
     Public GlobalNumber57 As Integer = 1
     Public GlobalText48 As String = ""
-    Public AppEdition As FHV7djYHqFocSxyfCp = 0
+    Public AppEdition As Edition = 0
     ''' <summary>
     ''' IIf evaluates both arguments, so both resources are loaded. These three fields read
     ''' AppEdition once, when the module initialises its fields in declaration order. AppEdition
