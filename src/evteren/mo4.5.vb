@@ -22,15 +22,15 @@ Partial Public Class mo4
         ' This runs only for a positive TaskId; zero or below skips it, as it skips the
         ' matching statement after the loop.
         If MarkInfo.TaskId > 0 Then
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(23), MarkInfo.TaskId)
-            ANrxVGBwyx.add(hAZx1IioTv)
+            markSql = String.Format(clsDll.GetSqlMo4(23), MarkInfo.TaskId)
+            cDATA.add(markSql)
         End If
         ' MarkTimes goes up by one on every submit, before any grading.
         MarkInfo.MarkTimes = MarkInfo.MarkTimes + 1
-        ANrxVGBwyx.add(clsDll.GetSqlMo4(24))
-        Dim mydss As New System.Data.DataView(ANrxVGBwyx.DsData(clsDll.GetSqlMo4(25)))
-        Dim mydss1 As New System.Data.DataView(ANrxVGBwyx.DsData(clsDll.GetSqlMo4(26)))
-        Dim mydss2 As New System.Data.DataView(ANrxVGBwyx.DsData(clsDll.GetSqlMo4(27)))
+        cDATA.add(clsDll.GetSqlMo4(24))
+        Dim mydss As New System.Data.DataView(cDATA.DsData(clsDll.GetSqlMo4(25)))
+        Dim mydss1 As New System.Data.DataView(cDATA.DsData(clsDll.GetSqlMo4(26)))
+        Dim mydss2 As New System.Data.DataView(cDATA.DsData(clsDll.GetSqlMo4(27)))
         ' Each table gets its own new DataColumn because one column object can belong to only one
         ' table. DefaultValue 0 also fills rows already loaded, so the sums below start from 0
         ' rather than DBNull. Column 4468 sums attempted points per level and 81756 sums earned
@@ -66,7 +66,7 @@ Partial Public Class mo4
         ' The query text is kept because the same text is handed to update after the loop to write
         ' the changed rows back.
         Dim sql As String = clsDll.GetSqlMo4(28)
-        Y04xywSU02 = New System.Data.DataView(ANrxVGBwyx.DsData(sql))
+        questionRows = New System.Data.DataView(cDATA.DsData(sql))
         ' cc totals the points of every question, rcfz the points earned, c11 the points of rows
         ' scored here, and c21 the points of rows typed above 10. zql, zcs and zqs count
         ' full-mark, other and empty answers.
@@ -82,8 +82,8 @@ Partial Public Class mo4
         ProgressBar1.Minimum = 0
         ' Maximum is Count - 1 to match Value = i below. With no rows it is left as it was, and
         ' the loop does not run.
-        If Y04xywSU02.Count > 0 Then
-            ProgressBar1.Maximum = Y04xywSU02.Count - 1
+        If questionRows.Count > 0 Then
+            ProgressBar1.Maximum = questionRows.Count - 1
         End If
         Dim tmps1 As String = ""
         Dim tmps2 As String = ""
@@ -91,145 +91,145 @@ Partial Public Class mo4
         Dim tmps4 As String = ""
         Dim scor As Decimal
         Dim fff As Integer
-        For i As Integer = 0 To Y04xywSU02.Count - 1
+        For i As Integer = 0 To questionRows.Count - 1
             ' Items are added in row order after the list was cleared, so ListView item i always
             ' matches row i. The color lines below rely on this.
-            ListView1.Items.Add(idz((Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65698)).ToString)))
-            cc = cc + Convert.ToDecimal(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)))
+            ListView1.Items.Add(idz((questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65698)).ToString)))
+            cc = cc + Convert.ToDecimal(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)))
             ' A row whose answer field is empty counts only in cc and zqs. It skips scoring, the
             ' level totals, every counter and the review schedule, but still moves the progress
             ' bar.
-            If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65770)).ToString = "" Then
+            If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65770)).ToString = "" Then
                 zqs = zqs + 1
                 ListView1.Items.Item(i).BackColor = System.Drawing.Color.LightCyan
                 GoTo ALW1
             End If
-            ccs = ccs + Convert.ToDecimal(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)))
+            ccs = ccs + Convert.ToDecimal(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)))
             ' A total lands only when the filter finds exactly one row. A key with no match, or
             ' with duplicates, adds nothing at that level.
-            mydss.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4210)).ToString
+            mydss.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4210)).ToString
             If mydss.Count = 1 Then
-                mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)) = Val(mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468))) + Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)))
+                mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)) = Val(mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468))) + Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)))
             End If
             ' A chapter key that is empty or equal to the 4404 value is not totaled. The same rule
             ' guards the section key, and both checks repeat in the two scoring branches below.
-            If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> "" Then
-                mydss1.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString
+            If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> "" Then
+                mydss1.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString
                 If mydss1.Count = 1 Then
-                    mydss1.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)) += Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+                    mydss1.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)) += questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
                 End If
             End If
-            If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> "" Then
-                mydss2.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString
+            If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> "" Then
+                mydss2.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString
                 If mydss2.Count = 1 Then
-                    mydss2.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)) += Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+                    mydss2.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)) += questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
                 End If
             End If
-            If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" And Not (Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString) = 0) Then
-                tmps3 = tmps3 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
+            If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" And Not (Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString) = 0) Then
+                tmps3 = tmps3 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
             End If
             ' 101046 rises for every answered row. 19304 rises only when ShowAnswerMode is 0, and the
             ' wrong-answer pair 65716 and 19322 below follows the same rule.
-            Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101046)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101046)).ToString) + 1
+            questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101046)) = Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101046)).ToString) + 1
             If MarkInfo.ShowAnswerMode = 0 Then
-                Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19304)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19304)).ToString) + 1
+                questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19304)) = Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19304)).ToString) + 1
             End If
             ' Rows whose type in 3994 is above 10 are not scored here. Their points go to c21 and
             ' c12 and the row shows green. They stay out of c11 and rcfz. At each level their
             ' points count in the attempted total above but add nothing earned. They still reach
             ' the review schedule.
-            If Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) > 10 Then
-                c21 = c21 + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
-                c12 = c12 + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+            If Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) > 10 Then
+                c21 = c21 + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+                c12 = c12 + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
                 ListView1.Items.Item(i).BackColor = System.Drawing.Color.GreenYellow
                 GoTo ALW0
             End If
-            c11 = c11 + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+            c11 = c11 + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
             ' The type is mapped before scoring: 5 becomes 4, and 2 or 5 become 6 when MultiScoreMode
             ' is 1; other types pass through unchanged. Convert.ToInt32 throws on non-integer text
             ' such as 3.5, which the Val test above lets through.
-            fff = Convert.ToInt32(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString)
+            fff = Convert.ToInt32(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString)
             If fff = 5 Then
                 fff = 4
             End If
-            If Convert.ToInt32(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) = 2 And MarkInfo.MultiScoreMode = 1 Then
+            If Convert.ToInt32(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) = 2 And MarkInfo.MultiScoreMode = 1 Then
                 fff = 6
             End If
-            If Convert.ToInt32(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) = 5 And MarkInfo.MultiScoreMode = 1 Then
+            If Convert.ToInt32(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString) = 5 And MarkInfo.MultiScoreMode = 1 Then
                 fff = 6
             End If
-            scor = euux7axgCb.panti(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3954)).ToString, Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65770)).ToString, CDec(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)).ToString), fff)
-            Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = scor
+            scor = mK_0.panti(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3954)).ToString, questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65770)).ToString, CDec(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)).ToString), fff)
+            questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = scor
             ' Only a score equal to the question's full points counts as correct. Any lower score,
             ' partial credit included, takes the other branch: the row adds to zcs, turns red and
             ' raises the wrong-answer counters, yet its partial score still goes into rcfz and the
             ' level totals. Example: a 2-point question scored 1 adds 1 to rcfz and one to zcs.
-            If scor = Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)) Then
-                rcfz = rcfz + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
-                mydss.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4210)).ToString
+            If scor = questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978)) Then
+                rcfz = rcfz + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+                mydss.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4210)).ToString
                 If mydss.Count = 1 Then
-                    mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+                    mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
                 End If
-                If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> "" Then
-                    mydss1.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString
+                If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> "" Then
+                    mydss1.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString
                     If mydss1.Count = 1 Then
-                        mydss1.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss1.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+                        mydss1.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss1.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
                     End If
                 End If
-                If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> "" Then
-                    mydss2.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString
+                If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> "" Then
+                    mydss2.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString
                     If mydss2.Count = 1 Then
-                        mydss2.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss2.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
+                        mydss2.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss2.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3978))
                     End If
                 End If
                 zql = zql + 1
                 ' fh2 gathers the 3834 values of full-mark rows. fh1 gathers those of the other
                 ' rows, plus their nonzero 4384 values. Both go to login.yc after the loop.
-                fh2 = fh2 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3834)).ToString
+                fh2 = fh2 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3834)).ToString
                 ListView1.Items.Item(i).BackColor = System.Drawing.Color.GreenYellow
                 ' 101060 ends as 1 on full marks and 0 otherwise.
-                Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101060)) = 1
-                If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" Then
-                    If Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384))) <> 0 Then
-                        tmps1 = tmps1 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
+                questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101060)) = 1
+                If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" Then
+                    If Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384))) <> 0 Then
+                        tmps1 = tmps1 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
                     End If
                 End If
             Else
                 rcfz = rcfz + scor
-                mydss.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4210)).ToString
+                mydss.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4210)).ToString
                 If mydss.Count = 1 Then
                     mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + scor
                 End If
-                If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> "" Then
-                    mydss1.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString
+                If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString <> "" Then
+                    mydss1.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4254)).ToString
                     If mydss1.Count = 1 Then
                         mydss1.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss1.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + scor
                     End If
                 End If
-                If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> "" Then
-                    mydss2.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString
+                If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4404) And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString <> "" Then
+                    mydss2.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30012) + questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4294)).ToString
                     If mydss2.Count = 1 Then
                         mydss2.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) = mydss2.Item(0).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) + scor
                     End If
                 End If
                 zcs = zcs + 1
-                fh1 = fh1 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3834)).ToString
+                fh1 = fh1 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3834)).ToString
                 ListView1.Items.Item(i).BackColor = System.Drawing.Color.Red
-                Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65716)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65716)).ToString) + 1
+                questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65716)) = Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65716)).ToString) + 1
                 If MarkInfo.ShowAnswerMode = 0 Then
-                    Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19322)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19322)).ToString) + 1
+                    questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19322)) = Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(19322)).ToString) + 1
                 End If
-                Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101060)) = 0
-                If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" Then
-                    If Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384))) <> 0 Then
-                        fh1 = fh1 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
-                        tmps2 = tmps2 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
+                questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101060)) = 0
+                If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" Then
+                    If Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384))) <> 0 Then
+                        fh1 = fh1 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
+                        tmps2 = tmps2 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
                     End If
                 End If
             End If
 ALW0:
             If MarkInfo.AllowOvertime = 1 Then
-                If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)).ToString <> "" Then
+                If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)).ToString <> "" Then
                     Dim j As Integer = 0
                     Dim j1 As Integer = 0
                     Do While j <= 1
@@ -239,19 +239,19 @@ ALW0:
                         ' above never matches and stays where it is. The stored stamp is compared
                         ' as text with the current time in format 740, so the order holds only
                         ' while stamps are written in that same format, as the update below does.
-                        If Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) = 0 And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) < DateTime.Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
+                        If Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) = 0 And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) < DateTime.Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
                             j1 = 1
                             Exit Do
                         End If
-                        If Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) = 1 And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) < DateTime.Now.AddDays(-1).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
+                        If Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) = 1 And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) < DateTime.Now.AddDays(-1).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
                             j1 = 1
                             Exit Do
                         End If
-                        If Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) = 2 And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) < DateTime.Now.AddDays(-4).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
+                        If Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) = 2 And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) < DateTime.Now.AddDays(-4).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
                             j1 = 1
                             Exit Do
                         End If
-                        If Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) = 3 And Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) < DateTime.Now.AddDays(-7).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
+                        If Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) = 3 And questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) < DateTime.Now.AddDays(-7).ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)) Then
                             j1 = 1
                             Exit Do
                         End If
@@ -261,11 +261,11 @@ ALW0:
                     ' nonzero 4384 value joins tmps4 for the statement after the loop. Example:
                     ' stage 2 stamped five days ago becomes stage 3 stamped now.
                     If j1 <> 0 Then
-                        Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)) = Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) + 1
-                        Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) = Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740))
-                        If Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" Then
-                            If Val(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384))) <> 0 Then
-                                tmps4 = tmps4 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
+                        questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)) = Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71670)).ToString) + 1
+                        questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(71686)) = Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740))
+                        If questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString <> "" Then
+                            If Val(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384))) <> 0 Then
+                                tmps4 = tmps4 & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(858) & questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4384)).ToString
                             End If
                         End If
                     End If
@@ -276,33 +276,33 @@ ALW1:
         Next
         ' Everything the loop changed in the rows (scores, counters, flags, schedule stages) is
         ' written back only here, in one call after the loop.
-        ANrxVGBwyx.update(Y04xywSU02, sql)
+        cDATA.update(questionRows, sql)
 
         If tmps2 <> "" Then
             ' Substring(1) drops the separator put before the first value. This holds only while
             ' that separator is one character. The same applies to tmps4 below.
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(29), tmps2.Substring(1, tmps2.Length - 1))
-            ANrxVGBwyx.add(hAZx1IioTv)
+            markSql = String.Format(clsDll.GetSqlMo4(29), tmps2.Substring(1, tmps2.Length - 1))
+            cDATA.add(markSql)
         End If
         If tmps4 <> "" Then
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(30), DateTime.Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)), tmps4.Substring(1, tmps4.Length - 1))
-            ANrxVGBwyx.add(hAZx1IioTv)
+            markSql = String.Format(clsDll.GetSqlMo4(30), DateTime.Now.ToString(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(740)), tmps4.Substring(1, tmps4.Length - 1))
+            cDATA.add(markSql)
         End If
 
         ' A c21 above zero means some rows were not scored here, so the text shows their points
         ' alongside cc.
         If c21 > 0 Then
-            pf2.Text = ANrxVGBwyx.delZero(cc) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101074) & ANrxVGBwyx.delZero(c21)
+            pf2.Text = cDATA.delZero(cc) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101074) & cDATA.delZero(c21)
             Label14.Text = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101090)
         Else
-            pf2.Text = ANrxVGBwyx.delZero(cc) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(91804)
+            pf2.Text = cDATA.delZero(cc) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(91804)
             Label14.Text = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(101132)
         End If
         If MarkInfo.TaskId > 0 Then
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(31), cc, MarkInfo.TaskId)
-            ANrxVGBwyx.add(hAZx1IioTv)
+            markSql = String.Format(clsDll.GetSqlMo4(31), cc, MarkInfo.TaskId)
+            cDATA.add(markSql)
         End If
-        pf4.Text = ANrxVGBwyx.delZero(rcfz) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(91804)
+        pf4.Text = cDATA.delZero(rcfz) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(91804)
         If c11 > 0 Then
             ' Accuracy is rcfz / c11 * 100, rounded by Convert.ToInt32 to the nearest integer,
             ' with halves going to the even one. Example: 37 of 50 gives 74, and 72.5 gives 72.
@@ -400,17 +400,17 @@ ALW1:
         ' ResetFlag is cleared once its statement is queued, so the statement runs only once each
         ' time the flag is set.
         If MarkInfo.ResetFlag = 1 Then
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(32), MarkInfo.TaskId)
-            ANrxVGBwyx.add(hAZx1IioTv)
+            markSql = String.Format(clsDll.GetSqlMo4(32), MarkInfo.TaskId)
+            cDATA.add(markSql)
             MarkInfo.ResetFlag = 0
         End If
-        ' With anFxT0dOYk equal to 1, this form opens no2 and lets it paint through DoEvents. It
+        ' With openNextAfterMarking equal to 1, this form opens no2 and lets it paint through DoEvents. It
         ' then hides the main window if that form still exists, and disposes itself.
         ' Otherwise the form stays open on the results.
-        If anFxT0dOYk = 1 Then
-            ANrxVGBwyx.add(clsDll.GetSqlMo4(33))
-            hAZx1IioTv = String.Format(clsDll.GetSqlMo4(34), MarkInfo.NextId)
-            ANrxVGBwyx.add(hAZx1IioTv)
+        If openNextAfterMarking = 1 Then
+            cDATA.add(clsDll.GetSqlMo4(33))
+            markSql = String.Format(clsDll.GetSqlMo4(34), MarkInfo.NextId)
+            cDATA.add(markSql)
             Dim toF As New no2
             toF.Show()
             My.Application.DoEvents()

@@ -5,11 +5,9 @@ Partial Public Class mo4
 
     Private msgResult As Integer
     Private dkwjs As Integer
-    Private hAZx1IioTv As String
-    Private ANrxVGBwyx As accDataClass
-    Private Y04xywSU02 As DataView
-    Private euux7axgCb As MK
-    Private anFxT0dOYk As Integer
+    Private markSql As String
+    Private questionRows As DataView
+    Private openNextAfterMarking As Integer
     Private Const WM_HOTKEY As Integer = &H312
 
     ''' <summary>"Show the answer at once": the one setting, ExamConfig.InstantFeedback.</summary>
@@ -41,10 +39,10 @@ Partial Public Class mo4
         Next
         ShowOptions()
         Try
-            Y04xywSU02 = New DataView(ANrxVGBwyx.DsData(clsDll.GetSqlMo4(28)))
+            questionRows = New DataView(cDATA.DsData(clsDll.GetSqlMo4(28)))
             ListView1.Items.Clear()
-            For i As Integer = 0 To Y04xywSU02.Count - 1
-                ListView1.Items.Add(idz(Y04xywSU02.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65698)).ToString))
+            For i As Integer = 0 To questionRows.Count - 1
+                ListView1.Items.Add(idz(questionRows.Item(i).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65698)).ToString))
             Next
             Label6.Text = ListView1.Items.Count
             GongYong.zongtishu = ListView1.Items.Count
@@ -88,7 +86,7 @@ Partial Public Class mo4
             Dim i As Integer = ListView1.SelectedItems(0).Index
             Dim isNew As Boolean = Val(ids.Text) <> i + 1
             ids.Text = i + 1
-            Dim row As DataRowView = Y04xywSU02(i)
+            Dim row As DataRowView = questionRows(i)
             tiid.Text = row(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3834)).ToString
             Label21.Text = row(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3994)).ToString
             TextBox3.Text = row(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65770)).ToString

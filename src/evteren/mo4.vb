@@ -29,9 +29,9 @@ Partial Public Class mo4
 
     Public Sub New()
         InitializeComponent()
-        ' One data class, one marking helper and one option-picture dictionary under the fragments' names.
-        db = cDATA : adocurr = cDATA : acc = cDATA : accData = cDATA : da = cDATA : ANrxVGBwyx = cDATA
-        x1 = mK_0 : ms = mK_0 : euux7axgCb = mK_0
+        ' The fields assigned here are further names for the one data class, marking helper and dictionaries.
+        db = cDATA : adocurr = cDATA : acc = cDATA : accData = cDATA : da = cDATA
+        x1 = mK_0 : ms = mK_0
         optionImages = imageCache : LB1 = imageCache : images = imageCache
         dic = pageFlags : xmlDox = replaceTexts
     End Sub
