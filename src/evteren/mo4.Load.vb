@@ -25,7 +25,7 @@ Partial Public Class mo4
     End Property
 
     ''' <summary>
-    ''' Fills the option pictures (blank placeholders: the art is missing) under the keys the option
+    ''' Fills the option pictures (blank 48-pixel pictures) under the keys the option
     ''' handlers show, then the question list from the paper's rows, as SubmitAnswers rebuilds it.
     ''' </summary>
     Private Sub mo4_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
