@@ -27,7 +27,7 @@ Partial Public Class mo4
     Dim lbl8Value As String
     Dim dic As Dictionary(Of Integer, Byte)
 
-    Private Sub ListPanel(ByVal b As Object, ByVal C As EventArgs) Handles PictureBox13.Click
+    Private Sub PictureBox13_Click(ByVal b As Object, ByVal C As EventArgs) Handles PictureBox13.Click
         Try
 
 
@@ -73,7 +73,7 @@ Partial Public Class mo4
         End Try
     End Sub
 
-    Private Sub ListPanel1(ByVal b As Object, ByVal C As EventArgs) Handles PictureBox14.Click
+    Private Sub PictureBox14_Click(ByVal b As Object, ByVal C As EventArgs) Handles PictureBox14.Click
         Try
 
 
@@ -174,7 +174,7 @@ Partial Public Class mo4
         End Try
     End Sub
 
-    Private Sub FP4(ByVal b As Object, ByVal C As EventArgs)
+    Private Sub Button12_Click(ByVal b As Object, ByVal C As EventArgs)
         If Button12.Text = clsDll.u3Str(2828) Then
             If TextBox3.Text = "" Then TextBox3.Text = clsDll.u3Str(4652)
             If Label21.Text = 4 Then
@@ -256,7 +256,7 @@ Partial Public Class mo4
 
     End Sub
 
-    Private Sub TJ_Tick(ByVal b As Object, ByVal C As EventArgs) Handles Button6.Click
+    Private Sub Button6_Click(ByVal b As Object, ByVal C As EventArgs) Handles Button6.Click
         Static lastTick As Long = 0
         If (Environment.TickCount - lastTick) < 200 Then Exit Sub
         lastTick = Environment.TickCount

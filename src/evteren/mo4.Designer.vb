@@ -458,12 +458,12 @@ Partial Public Class mo4
         Me.Controls.AddRange(New Control() {GroupBox9, GroupBox10, Panel8, WebBrowser1, GroupBox4, ListView1, GroupBox3, GroupBox2, GroupBox1, Panel10, Panel9})
         Me.ClientSize = New Size(1000, 680)
         Me.Text = "mo4"
-        ' Handlers the fragments write without a Handles clause.
+        ' Handlers wired here instead of with a Handles clause.
         AddHandler Me.ClockTimer.Tick, AddressOf ClockTimer_Tick
         AddHandler Me.SubmitTimer.Tick, AddressOf SubmitAnswers
-        AddHandler Me.NextTimer.Tick, AddressOf DisableTabPage
+        AddHandler Me.NextTimer.Tick, AddressOf NextTimer_Tick
         AddHandler Me.AffixBtn.Click, AddressOf AffixBtn_Click
-        AddHandler Me.Button12.Click, AddressOf FP4
+        AddHandler Me.Button12.Click, AddressOf Button12_Click
         AddHandler Me.Button2.Click, AddressOf whuxuan
         AddHandler Me.Button4.Click, AddressOf whuxuan2
         AddHandler Me.Button8.Click, AddressOf CloseGroupBox10

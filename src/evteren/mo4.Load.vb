@@ -125,7 +125,7 @@ Partial Public Class mo4
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As Message)
-        If m.Msg = WM_HOTKEY AndAlso m.WParam.ToInt32 = 1 Then TJ_Tick(Nothing, Nothing)
+        If m.Msg = WM_HOTKEY AndAlso m.WParam.ToInt32 = 1 Then Button6_Click(Nothing, Nothing)
         If m.Msg = WM_HOTKEY AndAlso m.WParam.ToInt32 = 2 Then 下一题(Nothing, Nothing)
         MyBase.WndProc(m)
     End Sub

@@ -284,7 +284,7 @@ Partial Public Class mo4
     Private Sub HidePanel8(ByVal b As Object, ByVal c As EventArgs)
         Panel8.Visible = False
     End Sub
-    Private Sub DisableTabPage(ByVal b As Object, ByVal c As EventArgs)
+    Private Sub NextTimer_Tick(ByVal b As Object, ByVal c As EventArgs)
         NextTimer.Enabled = False
         PictureBox11_Click(Nothing, Nothing)
     End Sub
