@@ -55,7 +55,7 @@ Public Class CatalogueTests
         Return f
     End Function
 
-    ''' <summary>Puts one catalogue entry in the list (sx0 builds them from a hidden query) and selects it.</summary>
+    ''' <summary>Puts one catalogue entry in the list (FillTree builds them from a hidden query) and selects it.</summary>
     Private Shared Sub SelectEntry(ByVal f As zh1, ByVal kind As String, Optional ByVal key As String = "k")
         Ui.Run(Sub()
                    Dim it As ListViewItem = f.ListView1.Items.Add("Unit 1", key)

@@ -9,7 +9,6 @@ Namespace evteren
 Partial Public Class zh1
     Inherits System.Windows.Forms.Form
 
-    Dim jfktli As accDataClass = New accDataClass
     Dim 路径 As String '如d:\me\zw3\词汇\
     Dim tm As DataView
     Dim tbeeptitle As Threading.Thread
@@ -64,13 +63,13 @@ Partial Public Class zh1
                 s = s & " And (知识点 Is Null Or 知识点='')"
             End If
             ' '' and Null are tested separately because SQL treats them as different values.
-            If l97.Text = DD1 Then
+            If l97.Text = WholeRangeText Then
                 s = s & " And DD1<>''"
             Else
                 s = s & " And (DD1='' Or DD1 Is Null)"
             End If
             '------------
-            If l99.Text <> DD1 Then
+            If l99.Text <> WholeRangeText Then
                 ' Line feeds are stripped from the label text before matching 名称. If no row
                 ' matches, tm(0) throws and the Catch reports it. The filter stays set on tm
                 ' afterwards.
@@ -80,7 +79,7 @@ Partial Public Class zh1
             '------------
             sql = String.Format(clsDll.GetSqlZh1(10), 路径 & s)
 
-            Dim dv As New DataView(jfktli.DsData(sql))
+            Dim dv As New DataView(accData.DsData(sql))
             ' Returns before any ComData field is touched, so an empty result leaves the shared
             ' state unchanged.
             If dv.Count = 0 Then
@@ -103,7 +102,7 @@ Partial Public Class zh1
             '调整后生成试卷试题数量。
             sql = String.Format(clsDll.GetSqlZh1(11), xtsl)
             ' The chosen count is stored before the paper query is built.
-            jfktli.add(sql)
+            accData.add(sql)
             ComData.试卷试题数量 = xtsl
             If ComData.显示解析 = 0 Then
                 sql = String.Format(clsDll.GetSqlZh1(12), xtsl, 路径 & s)
@@ -159,8 +158,8 @@ Partial Public Class zh1
                         ' Kinds other than the three above leave names empty, so only 路径 restricts
                         ' the delete.
                         sql = String.Format(clsDll.GetSqlZh1(14), 路径 & names)
-                        jfktli.add(sql)
-                        sx0()
+                        accData.add(sql)
+                        FillTree()
                     End If
                 Else
                     MsgBoxEx.ShowInfo("请先选择要清空的章节。")
@@ -221,7 +220,7 @@ Partial Public Class zh1
                 End If
 
                 sql = String.Format(clsDll.GetSqlZh1(15), 路径 & s)
-                Dim dv As New DataView(jfktli.DsData(sql))
+                Dim dv As New DataView(accData.DsData(sql))
                 If dv.Count > 0 Then
                     ' Same name stripping as the double-click handler, but with Str10 appended in
                     ' place of Str9.
@@ -245,7 +244,7 @@ Partial Public Class zh1
 
                     '调整后生成试卷试题数量。
                     sql = String.Format(clsDll.GetSqlZh1(16), xtsl)
-                    jfktli.add(sql)
+                    accData.add(sql)
                     ComData.试卷试题数量 = xtsl
                     If ComData.显示解析 = 0 Then
                         ' The subquery draws xtsl random IDs through SQLite RANDOM() with LIMIT,
@@ -295,14 +294,14 @@ Partial Public Class zh1
         ' Item(0) throws if no row has 不调整='t', and this handler has no Try.
         ComData.设置视图.RowFilter = "不调整='t'"
         ComData.设置视图.Item(0).Item("不调整") = 1
-        jfktli.add(clsDll.GetSqlZh1(19))
+        accData.add(clsDll.GetSqlZh1(19))
     End Sub
 
     Private Sub HidePanel3_Click(ByVal b As Object, ByVal c As System.EventArgs)
         Panel3.Visible = False
         ComData.设置视图.RowFilter = "不调整='f'"
         ComData.设置视图.Item(0).Item("不调整") = 1
-        jfktli.add(clsDll.GetSqlZh1(20))
+        accData.add(clsDll.GetSqlZh1(20))
     End Sub
 
     Private Sub DragForm_MouseDown(ByVal b As Object, ByVal c As System.Windows.Forms.MouseEventArgs)

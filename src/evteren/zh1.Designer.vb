@@ -168,7 +168,7 @@ Partial Public Class zh1
         Me.Panel6.Size = New System.Drawing.Size(150, 120)
         Me.Panel6.Anchor = AnchorStyles.Top Or AnchorStyles.Right
         '
-        'Panel2, Panel3: tips, shown by sx1 while the settings ask for them
+        'Panel2, Panel3: tips, shown by ShowTips while the settings ask for them
         '
         Me.HidePanel2.Name = "HidePanel2"
         Me.HidePanel2.Text = "HidePanel2"

@@ -2,7 +2,7 @@ Namespace evteren
 Partial Public Class zh1
 
     ''' <summary>The whole-range text the filter labels are compared with (zh1.vb uses the same lookup).</summary>
-    Private ReadOnly Property DD1 As String
+    Private ReadOnly Property WholeRangeText As String
         Get
             Return StringTable.Decode(4404)
         End Get
@@ -14,14 +14,14 @@ Partial Public Class zh1
             ' unit filter from l99.
             路径 = " Where 1=1"
             m_id = -1
-            sx0()
+            FillTree()
         Catch ex As Exception
             MsgBoxEx.ShowWarning(ex, "zh1")
         End Try
     End Sub
 
     ''' <summary>Once the list is built: shows the tips that the settings have not turned off.</summary>
-    Private Sub sx1()
+    Private Sub ShowTips()
         If ComData.设置视图 Is Nothing Then Exit Sub
         ComData.设置视图.RowFilter = "不调整='t'"
         Panel2.Visible = ComData.设置视图.Count > 0

@@ -17,7 +17,7 @@ Partial Public Class zh1
     Private combSql As String
     Private m_id As Integer
 
-    Public Sub sx0()
+    Public Sub FillTree()
 
         ' Reset on every call so that conditions from an earlier refresh do not pile up; each
         ' later step appends to this string.
@@ -205,7 +205,7 @@ Partial Public Class zh1
         Next
 
         ' Called only after the whole list is built.
-        sx1()
+        ShowTips()
         Label6.Visible = False
     End Sub
 
