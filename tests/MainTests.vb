@@ -75,7 +75,7 @@ Public Class MainTests
                                           End Try
                                       End Sub) With {.IsBackground = True}
         t.Start()
-        ds.PRDBZKD.bgwpp = l.Prefixes.First()
+        ds.Session.baseUrl = l.Prefixes.First()
         Return l
     End Function
 
@@ -106,9 +106,9 @@ Public Class MainTests
         Assert.False(lg.Visible)
         Assert.Equal("alice", g_TrueName)
         Assert.Equal("alice", MoGJ.UserName)
-        Assert.Equal("alice", ds.PRDBZKD.nameid)
+        Assert.Equal("alice", ds.Session.nameid)
         Assert.Equal(g_UserID, MoGJ.UserId)
-        Assert.Equal(g_UserID, ds.PRDBZKD.userId)
+        Assert.Equal(g_UserID, ds.Session.userId)
         Assert.Equal(-1, g_ngaofen)
         Assert.Same(main, ShareApi.MainForm)
 
@@ -147,7 +147,7 @@ Public Class MainTests
         Assert.False(main.Timer1.Enabled)
         Assert.Empty(Ui.Seen)
 
-        ds.PRDBZKD.tipsShown = 1
+        ds.Session.tipsShown = 1
         Ui.Run(Sub() CallPrivate(main, "BackgroundWorker5_RunWorkerCompleted", main.BackgroundWorker5, New RunWorkerCompletedEventArgs(New Object() {"3", "a", "b", "0"}, Nothing, False)))
         Assert.Equal("3", main.Label1.Text)
         Assert.True(Ui.Run(Function() main.Label1.Visible))
@@ -165,7 +165,7 @@ Public Class MainTests
         Dim rows = down.ListView1.Items.Cast(Of ListViewItem)().Select(Function(it) String.Join(",", it.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToList()
         Assert.Equal({"Paper A,2024,7,5", "Paper B,2025,8,0"}, rows)
 
-        ds.PRDBZKD.tipsShown = 1
+        ds.Session.tipsShown = 1
         Ui.Run(Sub() CallPrivate(main, "BackgroundWorker5_RunWorkerCompleted", main.BackgroundWorker5, New RunWorkerCompletedEventArgs(New Object() {"0", "a", "b", "1"}, Nothing, False)))
         Assert.True(down.Visible)
         Ui.Pump(1500)
@@ -188,11 +188,11 @@ Public Class MainTests
         Dim got As New List(Of String)
         Dim l = Serve("1short", got)
         Try
-            ds.PRDBZKD.tipsShown = 0
+            ds.Session.tipsShown = 0
             Ui.Run(Sub() main.BackgroundWorker4.RunWorkerAsync())
             WaitIdle(main.BackgroundWorker4)
             Assert.Single(got)
-            Assert.Equal(0, ds.PRDBZKD.tipsShown)
+            Assert.Equal(0, ds.Session.tipsShown)
             Assert.Empty(Ui.Seen)
         Finally
             l.Stop()
@@ -202,7 +202,7 @@ Public Class MainTests
         Try
             Ui.Run(Sub() main.BackgroundWorker4.RunWorkerAsync())
             WaitIdle(main.BackgroundWorker4)
-            Assert.Equal(1, ds.PRDBZKD.tipsShown)
+            Assert.Equal(1, ds.Session.tipsShown)
             Assert.Equal({"frmTips2"}, Ui.Seen)
             ' The tip window was opened on the main window's thread, not the worker's.
             Assert.Equal(0, Ui.OffThread)
@@ -214,12 +214,12 @@ Public Class MainTests
     <Fact>
     Public Sub Timer5_AsksTheExamAlertOnce_AndStops()
         Dim main As frmMain = SignIn("alice")
-        ds.PRDBZKD.ks_alert = "exam alert"
+        ds.Session.ks_alert = "exam alert"
         Ui.Answer = DialogResult.No
         Ui.Run(Sub() main.Timer5.Enabled = True)
         Ui.Pump(2500)
         Assert.Equal({"exam alert"}, Ui.Seen)
-        Assert.Equal("", ds.PRDBZKD.ks_alert)
+        Assert.Equal("", ds.Session.ks_alert)
         Assert.False(main.Timer5.Enabled)
     End Sub
 

@@ -8,7 +8,6 @@ Partial Public Class frmMain
     Public Sub New()
         InitializeComponent()
         adocmd = New accDataClass
-        m_myData = adocmd
     End Sub
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load

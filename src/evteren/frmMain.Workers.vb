@@ -17,7 +17,6 @@ Namespace evteren
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private m_myData As accDataClass
     Private blshow As Boolean
     Private downForm As download
     Private Delegate Sub MyDelegate() '事件委托
@@ -67,10 +66,10 @@ Partial Public Class frmMain
 
                 Try
                     ' Marks the exam row with XXid 0 by setting CR to 1; errors here are ignored.
-                    ds.PRDBZKD.dvKaoshi.RowFilter = "XXid='" & 0 & "'"
+                    ds.Session.dvKaoshi.RowFilter = "XXid='" & 0 & "'"
 
-                    If ds.PRDBZKD.dvKaoshi.Count > 0 Then
-                        ds.PRDBZKD.dvKaoshi.Item(0).Item("CR") = 1
+                    If ds.Session.dvKaoshi.Count > 0 Then
+                        ds.Session.dvKaoshi.Item(0).Item("CR") = 1
                     End If
 
                 Catch ex As Exception
@@ -85,7 +84,7 @@ Partial Public Class frmMain
         End Try
 
         ' Tips are fetched only while tipsShown is 0 and the worker is idle.
-        If ds.PRDBZKD.tipsShown = 0 Then
+        If ds.Session.tipsShown = 0 Then
             If Not (BackgroundWorker4.IsBusy) Then
                 Call BackgroundWorker4.RunWorkerAsync()
             End If
@@ -114,7 +113,7 @@ Partial Public Class frmMain
         Dim b As String = login.cuotigengxin()
 
         ' When ls is 2 the list is not loaded and 0 is returned.
-        If ds.PRDBZKD.ls <> 2 Then
+        If ds.Session.ls <> 2 Then
             n = LoadWrongList(b)
         End If
         Return n
@@ -123,40 +122,40 @@ Partial Public Class frmMain
         Dim sql As String = ""
         '===================================================
         If lx = 0 Then
-            If ds.PRDBZKD.hc <> "" Then
+            If ds.Session.wrongPageUrl <> "" Then
 
                 ie.ti.Text = "考试错题"
-                ie.WebBrowser1.Navigate(ds.PRDBZKD.hc)
+                ie.WebBrowser1.Navigate(ds.Session.wrongPageUrl)
                 ' Single quotes are doubled because the value is placed inside an SQL string
                 ' literal.
-                sql = String.Format(clsDll.GetSqlMain(18), ds.PRDBZKD.hc.Replace("'", "''"))
-                m_myData.add(sql)
+                sql = String.Format(clsDll.GetSqlMain(18), ds.Session.wrongPageUrl.Replace("'", "''"))
+                adocmd.add(sql)
                 ' Cleared so the same paper is not opened again.
-                ds.PRDBZKD.hc = ""
+                ds.Session.wrongPageUrl = ""
                 ie.Show()
                 ie.BringToFront()
 
             End If
         Else
-            If ds.PRDBZKD.ks_alert <> "" Then
-                ds.PRDBZKD.alertReplay = MsgBoxEx.ShowYesNo("" & ds.PRDBZKD.ks_alert & "")
+            If ds.Session.ks_alert <> "" Then
+                ds.Session.alertReplay = MsgBoxEx.ShowYesNo(ds.Session.ks_alert)
 
                 ' Only a reply of 1 opens the URL. The alert is cleared afterwards either way, so
                 ' it is asked only once.
-                If ds.PRDBZKD.alertReplay = 1 Then
-                    ds.PRDBZKD.OpenUrl(ds.PRDBZKD.bgwpp & clsDll.GetSqlMain(19) & ds.PRDBZKD.userId & clsDll.GetSqlMain(20) & CType(ds.PRDBZKD.CSJB, String))
+                If ds.Session.alertReplay = 1 Then
+                    ds.Session.OpenUrl(ds.Session.baseUrl & clsDll.GetSqlMain(19) & ds.Session.userId & clsDll.GetSqlMain(20) & ds.Session.CSJB)
                 End If
-                ds.PRDBZKD.ks_alert = ""
+                ds.Session.ks_alert = ""
             End If
 
-            If ds.PRDBZKD.testbenfenKZ = 1 Then
+            If ds.Session.testbenfenKZ = 1 Then
                 ' Reset first so this block runs only once per request.
-                ds.PRDBZKD.testbenfenKZ = 0
+                ds.Session.testbenfenKZ = 0
                 Dim dv As DataView
-                If ds.PRDBZKD.sdcejunfen = 0 Then
-                    dv = New DataView(m_myData.DsData(clsDll.GetSqlMain(19)))
+                If ds.Session.sdcejunfen = 0 Then
+                    dv = New DataView(adocmd.DsData(clsDll.GetSqlMain(19)))
                 Else
-                    dv = New DataView(m_myData.DsData(clsDll.GetSqlMain(20)))
+                    dv = New DataView(adocmd.DsData(clsDll.GetSqlMain(20)))
                 End If
                 ' The dialog shows only when exactly two rows come back.
                 If dv.Count = 2 Then
@@ -166,11 +165,11 @@ Partial Public Class frmMain
                 End If
             End If
 
-            ds.PRDBZKD.htmlLoader.LoadWebHtml(False)
+            ds.Session.htmlLoader.LoadWebHtml(False)
             Try
-                ds.PRDBZKD.dvKaoshi.RowFilter = "XXid='" & 0 & "'"
-                If ds.PRDBZKD.dvKaoshi.Count > 0 Then
-                    ds.PRDBZKD.dvKaoshi.Item(0).Item("CR") = 1
+                ds.Session.dvKaoshi.RowFilter = "XXid='" & 0 & "'"
+                If ds.Session.dvKaoshi.Count > 0 Then
+                    ds.Session.dvKaoshi.Item(0).Item("CR") = 1
                 End If
             Catch ex As Exception
 
@@ -188,14 +187,14 @@ Partial Public Class frmMain
         Dim e As Integer = 0
         Try
             Dim arr() As String
-            If b.Length = 0 And ds.PRDBZKD.needList Then
-                Dim dv As New DataView(m_myData.DsData(clsDll.GetSqlMain(21)))
+            If b.Length = 0 And ds.Session.needList Then
+                Dim dv As New DataView(adocmd.DsData(clsDll.GetSqlMain(21)))
                 Dim ids As String = ""
                 For i As Integer = 0 To dv.Count - 1
                     ids = ids + (dv.Item(i).Item("") & "")
                 Next
-                b = ds.PRDBZKD.webService.shijuanliebiao3(ds.PRDBZKD.userId, ds.PRDBZKD.CSJB, ids, "", 0, 0, ds.PRDBZKD.lessonId, ds.PRDBZKD.gradeId, ds.PRDBZKD.nameid)
-                b = ds.PRDBZKD.webService2.shijuanliebiao_window(ds.PRDBZKD.schoolId, ds.PRDBZKD.CSJB, ds.PRDBZKD.typeList, "", 0, 0, ds.PRDBZKD.lessonId, ds.PRDBZKD.gradeId, 98, ds.PRDBZKD.nameid, ds.PRDBZKD.userId)
+                b = ds.Session.webService.shijuanliebiao3(ds.Session.userId, ds.Session.CSJB, ids, "", 0, 0, ds.Session.lessonId, ds.Session.gradeId, ds.Session.nameid)
+                b = ds.Session.webService2.shijuanliebiao_window(ds.Session.schoolId, ds.Session.CSJB, ds.Session.typeList, "", 0, 0, ds.Session.lessonId, ds.Session.gradeId, 98, ds.Session.nameid, ds.Session.userId)
             End If
             ' A new download window is created only when the list is longer than one character.
             If b.Length > 1 Then
@@ -217,8 +216,8 @@ Partial Public Class frmMain
                 End If
             Next
             ' Reached only when parsing succeeds, so an error leaves these values as they were.
-            ds.PRDBZKD.lastMsg = ""
-            ds.PRDBZKD.pendingCount = 0
+            ds.Session.lastMsg = ""
+            ds.Session.pendingCount = 0
             n = e
         Catch ex As Exception
             login.ShowNotify(ex.Message)
@@ -228,7 +227,7 @@ Partial Public Class frmMain
 
     Private Sub Timer5_Tick(sender As Object, e As EventArgs)
         If CanShowTips() Then
-            ds.PRDBZKD.MuksiFlag = 1
+            ds.Session.MuksiFlag = 1
             ' The timer is stopped before ckNr(1) runs, so it fires only once.
             Timer5.Enabled = False
             blshow = True
@@ -253,10 +252,10 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub 设置_Click(sender As Object, e As EventArgs)
-        If ds.PRDBZKD.cpacommend = 0 Then
-            ds.PRDBZKD.OpenUrl(clsDll.GetSqlMain(24))
+        If ds.Session.cpacommend = 0 Then
+            ds.Session.OpenUrl(clsDll.GetSqlMain(24))
         Else
-            ds.PRDBZKD.OpenUrl(clsDll.GetSqlMain(25))
+            ds.Session.OpenUrl(clsDll.GetSqlMain(25))
         End If
 
     End Sub
@@ -268,7 +267,7 @@ Partial Public Class frmMain
 
         Try
             Dim wreq As HttpWebRequest = WebRequest.Create(url)
-            wreq.Proxy = ds.PRDBZKD.webService.Proxy
+            wreq.Proxy = ds.Session.webService.Proxy
             wreq.ContentType = "text/html;charset=UTF-8"
             ' Both timeouts are 30 s. A WebException gives an empty string, and other errors go to
             ' the caller.
@@ -293,9 +292,9 @@ Partial Public Class frmMain
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As DoWorkEventArgs)
         Try
-            Dim urlnr As String = ds.PRDBZKD.bgwpp & clsDll.GetSqlMain(26) & CType(ds.PRDBZKD.CSJB, String) & clsDll.GetSqlMain(27) & System.Web.HttpUtility.UrlEncode(ds.PRDBZKD.nameid)
+            Dim urlnr As String = ds.Session.baseUrl & clsDll.GetSqlMain(26) & ds.Session.CSJB & clsDll.GetSqlMain(27) & System.Web.HttpUtility.UrlEncode(ds.Session.nameid)
             Dim gh As String = ""
-            If ds.PRDBZKD.cpacommend = 0 Then
+            If ds.Session.cpacommend = 0 Then
                 urlnr = urlnr & clsDll.GetSqlMain(28)
             Else
                 urlnr = urlnr & clsDll.GetSqlMain(29)
@@ -313,18 +312,18 @@ Partial Public Class frmMain
             ' The first character is a flag and is not part of the text. If it matches and the
             ' stored setting is 1, the tip is skipped.
             Dim c As String = h.Substring(0, 1)
-            Dim ts As Integer = Val(ds.PRDBZKD.lixid(clsDll.GetSqlMain(30), clsDll.GetSqlMain(31)))
+            Dim ts As Integer = Val(ds.Session.ReadIni(clsDll.GetSqlMain(30), clsDll.GetSqlMain(31)))
 
             If c = clsDll.GetSqlMain(0) And ts = 1 Then
                 Exit Sub
             End If
             ' Set before display, so the tip is not fetched again.
-            ds.PRDBZKD.tipsShown = 1
+            ds.Session.tipsShown = 1
             h = h.Substring(1)
 
-            Dim ttttt As New frmTips2
-            ttttt.ShowTipText(h)
-            ttttt.ShowDialog()
+            Dim tipForm As New frmTips2
+            tipForm.ShowTipText(h)
+            tipForm.ShowDialog()
         Catch ex As Exception
             MsgBoxEx.ShowWarning(ex)
         End Try
@@ -371,7 +370,7 @@ Partial Public Class frmMain
             Dim pro As New Process
             With pro.StartInfo
                 .FileName = path
-                .Arguments = ds.PRDBZKD.FJRTZ
+                .Arguments = ds.Session.startArguments
                 .WindowStyle = ProcessWindowStyle.Normal
             End With
             pro.Start()

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 
 Namespace evteren
 ''' <summary>
-''' The sign-in window, the program's main form. Signing in (a plain stand-in check: a name is
+''' The sign-in window, the program's main form. Signing in (only a name is
 ''' needed) sets the session values and opens the main window; this window then hides. It also
 ''' holds the session's background work: results reported to the platform (yc, ksfs) and the
 ''' catalogue opened from the main window (BackgroundWorker2).
@@ -33,8 +33,8 @@ Partial Public Class login
         g_UserID = id
         MoGJ.UserName = name
         MoGJ.UserId = id
-        ds.PRDBZKD.nameid = name
-        ds.PRDBZKD.userId = id
+        ds.Session.nameid = name
+        ds.Session.userId = id
         mojuan.YongHuMa = name
         g_bStatInfoFromServer = 1
         ShareApi.MainForm = New frmMain
@@ -44,7 +44,7 @@ Partial Public Class login
 
     ''' <summary>The papers queued for this user on the platform (the wrong-question update list).</summary>
     Public Shared Function cuotigengxin() As String
-        Return ds.PRDBZKD.webService.shijuanliebiao3(ds.PRDBZKD.userId, ds.PRDBZKD.CSJB, "", "", 0, 0, ds.PRDBZKD.lessonId, ds.PRDBZKD.gradeId, ds.PRDBZKD.nameid)
+        Return ds.Session.webService.shijuanliebiao3(ds.Session.userId, ds.Session.CSJB, "", "", 0, 0, ds.Session.lessonId, ds.Session.gradeId, ds.Session.nameid)
     End Function
 
     ''' <summary>Shows a message to the user; callable from any thread.</summary>
@@ -62,12 +62,12 @@ Partial Public Class login
 
     ''' <summary>Reports the question ids answered wrong and right to the platform.</summary>
     Public Sub yc(ByVal wrongIds As String, ByVal rightIds As String)
-        Report(Sub() ds.PRDBZKD.webService.yc(ds.PRDBZKD.nameid, wrongIds, rightIds))
+        Report(Sub() ds.Session.webService.yc(ds.Session.nameid, wrongIds, rightIds))
     End Sub
 
     ''' <summary>Reports a marked exam's score to the platform's task.</summary>
     Public Sub ksfs(ByVal total As Decimal, ByVal score As Decimal, ByVal timeText As String, ByVal userCode As String, ByVal taskId As Integer, ByVal groupId As Object)
-        Report(Sub() ds.PRDBZKD.webService.ksfs(ds.PRDBZKD.nameid, total, score, timeText, userCode, taskId, groupId))
+        Report(Sub() ds.Session.webService.ksfs(ds.Session.nameid, total, score, timeText, userCode, taskId, groupId))
     End Sub
 
     Private Sub Report(ByVal send As Action)

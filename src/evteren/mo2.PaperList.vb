@@ -22,7 +22,7 @@ Partial Public Class mo2
             For Each r As DataRow In accData.DsData("select distinct TiHao from shiti").Rows
                 held.Add(r(0).ToString)
             Next
-            Dim b As String = ds.PRDBZKD.webService.shijuanliebiao3(MoGJ.UserId, ds.PRDBZKD.CSJB, "", "", 0, 0, ds.PRDBZKD.lessonId, ds.PRDBZKD.gradeId, MoGJ.UserName)
+            Dim b As String = ds.Session.webService.shijuanliebiao3(MoGJ.UserId, ds.Session.CSJB, "", "", 0, 0, ds.Session.lessonId, ds.Session.gradeId, MoGJ.UserName)
             For Each p As String In b.Split("|"c)
                 If p = "" Then Continue For
                 Dim x() As String = p.Split("┆"c)

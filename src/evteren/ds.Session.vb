@@ -1,14 +1,14 @@
 Namespace evteren.ds
     ''' <summary>The session's shared values used by the main window (its notices, paper list and tips).</summary>
-    Public Module PRDBZKD
+    Public Module Session
         Public alertReplay As Integer
-        Public bgwpp As String = ShareApi.PzService.Url
+        Public baseUrl As String = ShareApi.PzService.Url
         Public cpacommend As Integer
         Public CSJB As Integer
         Public dvKaoshi As DataView
-        Public FJRTZ As String = ""
+        Public startArguments As String = ""
         Public gradeId As Integer
-        Public hc As String = ""
+        Public wrongPageUrl As String = ""
         Public ks_alert As String = ""
         Public lastMsg As String = ""
         Public lessonId As Integer
@@ -46,7 +46,7 @@ Namespace evteren.ds
             ShareApi.OpenLink(url)
         End Sub
 
-        Public Function lixid(ByVal section As String, ByVal key As String) As String
+        Public Function ReadIni(ByVal section As String, ByVal key As String) As String
             Return ShareApi.ReadIni(section, key)
         End Function
     End Module
