@@ -163,22 +163,22 @@ Partial Module ShareApi
     Public Sub SetTitleButtons(ByVal sender As System.Object, ByVal c As MyButton, ByVal maxBtn As MyButton, ByVal minBtn As MyButton)
 
 
-        Dim Min_Max_Close_Num As Boolean = False
-        Dim IsClose_Max As Boolean = False
-        Dim IsMin_Max As Boolean = False
+        Dim hasMin As Boolean = False
+        Dim hasClose As Boolean = False
+        Dim hasMax As Boolean = False
 
-        IsClose_Max = c IsNot Nothing
-        IsMin_Max = maxBtn IsNot Nothing
-        Min_Max_Close_Num = minBtn IsNot Nothing
+        hasClose = c IsNot Nothing
+        hasMax = maxBtn IsNot Nothing
+        hasMin = minBtn IsNot Nothing
 
-        If Min_Max_Close_Num Then
+        If hasMin Then
             minBtn.ImageDefault = My.Resources.btn_min_normal
             minBtn.ImageMove = My.Resources.btn_min_highlight
             minBtn.ImageDown = My.Resources.btn_min_down
 
         End If
 
-        If IsClose_Max Then
+        If hasClose Then
 
             c.ImageDefault = My.Resources.btn_close_normal
             c.ImageMove = My.Resources.btn_close_highlight
@@ -186,7 +186,7 @@ Partial Module ShareApi
 
         End If
 
-        If IsMin_Max Then
+        If hasMax Then
 
             maxBtn.ImageDefault = My.Resources.btn_max_normal
             maxBtn.ImageMove = My.Resources.btn_max_highlight
@@ -195,18 +195,17 @@ Partial Module ShareApi
         End If
 
         ' Only three layouts are placed: close alone, close with minimise, and all three. Other
-        ' combinations keep their positions. Buttons sit right-aligned at y = -2 and overlap by 1
-        ' to 3 pixels. With a 400-pixel form and a 30-pixel close button, close lands at x = 372.
-        If Not Min_Max_Close_Num And Not IsMin_Max And IsClose_Max Then
+        ' combinations keep their positions.
+        If Not hasMin And Not hasMax And hasClose Then
 
             c.Location = New Point(sender.Width - c.Width + 1 + 1, -2)
 
-        ElseIf Not IsMin_Max And IsClose_Max And Min_Max_Close_Num Then
+        ElseIf Not hasMax And hasClose And hasMin Then
 
             c.Location = New Point(sender.Width - c.Width + 1 + 1, -2)
             minBtn.Location = New Point(c.Left - minBtn.Width + 1 + 1 + 1, -2)
 
-        ElseIf IsMin_Max And IsClose_Max And Min_Max_Close_Num Then
+        ElseIf hasMax And hasClose And hasMin Then
 
             c.Location = New Point(sender.Width - c.Width + 1 + 1, -2)
             maxBtn.Location = New Point(c.Left - maxBtn.Width + 1, -2)
@@ -232,23 +231,23 @@ Partial Module ShareApi
     Public Sub DrawFormBorder(frm As Form, e As PaintEventArgs)
 
         Dim grap As Graphics = e.Graphics
-        Dim px1__ As New Pen(Color.FromArgb(88, 88, 88), 1) '绘制下笔为88,88,88颜色,宽度为1
-        Dim px2__ As New Pen(Color.FromArgb(156, 218, 249), 1) '绘制下笔为156,218,249颜色,宽度为1
+        Dim outerPen As New Pen(Color.FromArgb(88, 88, 88), 1) '绘制下笔为88,88,88颜色,宽度为1
+        Dim innerPen As New Pen(Color.FromArgb(156, 218, 249), 1) '绘制下笔为156,218,249颜色,宽度为1
 
         'frm.Width - 1, frm.Height - 1为最大宽度和高度所占的值,由于从0开始计算,所以要-1.
         '减去1像素，画线外围
-        grap.DrawLine(px1__, 0, 0, 0, (frm.Height - 1))
-        grap.DrawLine(px1__, 0, 0, (frm.Width), 0)
-        grap.DrawLine(px1__, 0, (frm.Height - 1), (frm.Width - 1), (frm.Height - 1))
-        grap.DrawLine(px1__, (frm.Width - 1), 0, (frm.Width - 1), (frm.Height - 1))
+        grap.DrawLine(outerPen, 0, 0, 0, (frm.Height - 1))
+        grap.DrawLine(outerPen, 0, 0, (frm.Width), 0)
+        grap.DrawLine(outerPen, 0, (frm.Height - 1), (frm.Width - 1), (frm.Height - 1))
+        grap.DrawLine(outerPen, (frm.Width - 1), 0, (frm.Width - 1), (frm.Height - 1))
 
         '减去2像素，画线里圈
-        grap.DrawLine(px2__, 1, 1, 1, (frm.Height - 2))
-        grap.DrawLine(px2__, 1, 1, (frm.Width - 2), 1)
-        grap.DrawLine(px2__, 1, (frm.Height - 2), (frm.Width - 2), (frm.Height - 2))
-        grap.DrawLine(px2__, (frm.Width - 2), 1, (frm.Width - 2), (frm.Height - 2))
-        px1__.Dispose()
-        px2__.Dispose()
+        grap.DrawLine(innerPen, 1, 1, 1, (frm.Height - 2))
+        grap.DrawLine(innerPen, 1, 1, (frm.Width - 2), 1)
+        grap.DrawLine(innerPen, 1, (frm.Height - 2), (frm.Width - 2), (frm.Height - 2))
+        grap.DrawLine(innerPen, (frm.Width - 2), 1, (frm.Width - 2), (frm.Height - 2))
+        outerPen.Dispose()
+        innerPen.Dispose()
 
     End Sub
 
@@ -413,17 +412,15 @@ Partial Module ShareApi
             If ReadIni("userinfo", "init") = "0" Then
                 Return
             End If
-            Dim lngon As Integer = GetIEVersion()
+            Dim ieVersion As Integer = GetIEVersion()
 
-            ' An unknown version (-1) or an unparsed one (0) also falls to 8000. Versions above 11
-            ' write nothing.
-            If lngon <= 8 Then
+            If ieVersion <= 8 Then
                 SetBrowserEmulation(8000, False)
-            ElseIf lngon = 9 Then
+            ElseIf ieVersion = 9 Then
                 SetBrowserEmulation(9000, False)
-            ElseIf lngon = 10 Then
+            ElseIf ieVersion = 10 Then
                 SetBrowserEmulation(10000, False)
-            ElseIf lngon = 11 Then
+            ElseIf ieVersion = 11 Then
                 SetBrowserEmulation(11000, False)
 
             End If
@@ -610,13 +607,9 @@ Partial Module ShareApi
                 Return
             End If
             link = link.Replace("＜", "<")
-            Dim s_lp As IntPtr = IntPtr.Zero
-            Dim slp1 As String = "open"
-            Dim slp3 As String = ""
-            Dim slp4 As String = ""
             ' 3 is SW_SHOWMAXIMIZED. The empty strings pass no parameters and no working
             ' directory.
-            Dim re As IntPtr = ShellExecute(s_lp, slp1, link, slp3, slp4, 3)
+            Dim re As IntPtr = ShellExecute(IntPtr.Zero, "open", link, "", "", 3)
 
             ' ShellExecute returns a value above 32 on success. A value of 32 or less is an error
             ' code and sends the link to the browser fallback.
@@ -749,8 +742,6 @@ Partial Module ShareApi
             byCode = &H6F + CInt(kStr) 'F1-112  F2-113 类推
         End If
 
-        ' Accepted key codes are 49 to 57 ("1" to "9") and 65 ("A") to 123 (F12). A rejected key
-        ' also clears the saved shortcut.
         If Not (byCode >= Asc("1") And byCode <= Asc("9") Or byCode >= Asc("A") And byCode <= &H7B) Then
             MsgBoxEx.ShowWarning("请设置1~9或A-Z+F1~F12的快捷键!")
             WriteIni("shortkey", "temp", "")
@@ -773,8 +764,6 @@ Partial Module ShareApi
             Else
 
                 If IsShowMsg Then MsgBoxEx.ShowInfo("快捷键设置成功！")
-                ' The shortcut is saved only after registration succeeds, so this path never
-                ' stores a key that failed to register.
                 WriteIni("shortkey", "temp", hotKey)
 
             End If
@@ -787,9 +776,6 @@ Partial Module ShareApi
 
 #Region "Check System"
 
-    ''' <summary>
-    ''' Always shows the refusal message and returns False.
-    ''' </summary>
     Public Function CheckSystem() As Boolean
         MsgBoxEx.ShowWarning("对不起，当前操作系统的登录信息不符合要求，无法启动考试！")
         Return False
@@ -813,7 +799,7 @@ Partial Module ShareApi
         ' Substring(i, 1) walks UTF-16 code units, so a character outside the Basic Multilingual
         ' Plane counts as two entries.
         For i = 0 To string1.Length - 1
-            Dim tmpstr As String = string1.Substring(i, 1).ToString
+            Dim tmpstr As String = string1.Substring(i, 1)
             ' The first character seeds the set, so the IndexOf below finds it and it is not added
             ' twice. Later repeats are skipped the same way.
             If CountAvgStr.Length = 0 Then
@@ -825,7 +811,7 @@ Partial Module ShareApi
             End If
         Next
         For i = 0 To StringKey.Length - 1
-            Dim tmpstr As String = StringKey.Substring(i, 1).ToString
+            Dim tmpstr As String = StringKey.Substring(i, 1)
             If CountKeyStr.Length = 0 Then
                 CountKeyStr = tmpstr
             End If
@@ -837,34 +823,30 @@ Partial Module ShareApi
         ' Both branches count the same pairs, because each distinct character matches at most once
         ' in the other set. The split only changes which set drives the outer loop.
         If CountAvgStr.Length >= CountKeyStr.Length Then
-            Dim Conuntc As Integer = 0
+            Dim sharedCount As Integer = 0
             For i = 0 To CountKeyStr.Length - 1
                 For j = 0 To CountAvgStr.Length - 1
-                    If CountKeyStr.Substring(i, 1).ToString = CountAvgStr.Substring(j, 1).ToString Then
-                        Conuntc = Conuntc + 1
+                    If CountKeyStr.Substring(i, 1) = CountAvgStr.Substring(j, 1) Then
+                        sharedCount = sharedCount + 1
                     End If
                 Next
             Next
             ' The denominator is the union size, which is at least 1 here because both sets are
             ' non-empty.
-            Return Math.Round(((Conuntc * 100) / (CountAvgStr.Length + CountKeyStr.Length - Conuntc)), 2)
+            Return Math.Round(((sharedCount * 100) / (CountAvgStr.Length + CountKeyStr.Length - sharedCount)), 2)
         Else
-            Dim Conuntc As Integer = 0
+            Dim sharedCount As Integer = 0
             For i = 0 To CountAvgStr.Length - 1
                 For j = 0 To CountKeyStr.Length - 1
-                    If CountAvgStr.Substring(i, 1).ToString = CountKeyStr.Substring(j, 1).ToString Then
-                        Conuntc = Conuntc + 1
+                    If CountAvgStr.Substring(i, 1) = CountKeyStr.Substring(j, 1) Then
+                        sharedCount = sharedCount + 1
                     End If
                 Next
             Next
-            Return Math.Round(((Conuntc * 100) / (CountAvgStr.Length + CountKeyStr.Length - Conuntc)), 2)
+            Return Math.Round(((sharedCount * 100) / (CountAvgStr.Length + CountKeyStr.Length - sharedCount)), 2)
         End If
     End Function
 
-    ''' <summary>
-    ''' Examples: "" or one character gives "干...", "ab" gives "a...", and "abcd" and "abcde" both
-    ''' give "abc...". Six or more characters drop the last two, so "abcdefg" gives "abcde...".
-    ''' </summary>
     Public Function ShortenText(ByVal s1 As String) As String '测试试题干
         Dim s2 As String = ""
         If (s1.Length <= 1) Then
@@ -890,8 +872,6 @@ Partial Module ShareApi
     ''' </summary>
     Private Function GetDesktopListView() As IntPtr
         Dim hdlDesk As IntPtr = IntPtr.Zero
-        Dim hdlShell As IntPtr = IntPtr.Zero
-        Dim hdlView As IntPtr = IntPtr.Zero
 
 
         'Obtain desktop window handle
@@ -1053,15 +1033,15 @@ Partial Module ShareApi
 #End Region
     Public GlobalNumber57 As Integer = 1
     Public GlobalText48 As String = ""
-    Public AppEdition As Edition = 0
+    Public AppEdition As Edition = Edition.bc
     ''' <summary>
     ''' IIf evaluates both arguments, so both resources are loaded. These three fields read
     ''' AppEdition once, when the module initialises its fields in declaration order. AppEdition
     ''' must stay declared above them, and later changes to it do not update them.
     ''' </summary>
-    Public AppIcon As Icon = IIf(AppEdition = 0, My.Resources.ico_bc, My.Resources.ico_emf)
-    Public AppImage As Bitmap = IIf(AppEdition = 0, My.Resources.icon_bc, My.Resources.icon_emf)
-    Public AppTitle As String = IIf(AppEdition = 0, "易满分", "万能答题卡")
+    Public AppIcon As Icon = IIf(AppEdition = Edition.bc, My.Resources.ico_bc, My.Resources.ico_emf)
+    Public AppImage As Bitmap = IIf(AppEdition = Edition.bc, My.Resources.icon_bc, My.Resources.icon_emf)
+    Public AppTitle As String = IIf(AppEdition = Edition.bc, "易满分", "万能答题卡")
     Public GlobalNumber58 As Integer = 0
     Public GlobalNumber59 As Integer = 0
     Public ForceCloseText As String = "强制关闭"
