@@ -15,8 +15,6 @@ Friend Class HighResolutionTimer
         vvLeT5j3V1N1c64UUD6.gsBHmQjQTOlJKFpFBkV.EI4vYglz4bJap()
         startTime = 0
         endTime = 0
-        ' Without a high-resolution counter no frequency is available, so creation fails with the
-        ' Win32 error.
         If (Not QueryPerformanceFrequency(frequency)) Then
             Throw New ComponentModel.Win32Exception()
         End If
@@ -34,9 +32,7 @@ Friend Class HighResolutionTimer
 
     Public ReadOnly Property DurationSeconds() As Double
         Get
-            ' Elapsed counter ticks divided by ticks per second, e.g. 3,000,000 ticks at
-            ' 10,000,000 per second gives 0.3 seconds.
-            Return CDbl((endTime - startTime)) / CDbl(frequency)
+            Return (endTime - startTime) / frequency
         End Get
     End Property
 End Class

@@ -30,9 +30,6 @@ Friend Class FullPictureBox
     End Get
   End Property
 
-  ''' <summary>
-  ''' Defaults to True, so by default the control disposes an image when a new one replaces it.
-  ''' </summary>
   Private disposeImagePictureBox_ As Boolean = True
   <System.ComponentModel.DefaultValue(True)> _
   <System.ComponentModel.Bindable(True)> _
@@ -120,7 +117,6 @@ Friend Class FullPictureBox
       pictureBox_Renamed.Left = 0
       pictureBox_Renamed.Top = 0
       Me.AutoScroll = False
-      ' With no image, GetFullDisplayRate returns 100.
       ZoomRate = GetFullDisplayRate()
       imageSizeMode_ = PictureBoxSizeMode.Zoom
     ElseIf imageSizeMode_ = PictureBoxSizeMode.Zoom Then
@@ -152,7 +148,6 @@ Friend Class FullPictureBox
     SetPictureBoxCursor()
     pictureBox_Renamed.Invalidate()
     If Not ZoomStatusChangedEvent Is Nothing Then
-      ' The whole picture counts as shown only when the box fits the client in both dimensions.
       Dim isFullPictureShown As Boolean = pictureBox_Renamed.Width <= Me.ClientSize.Width AndAlso Not (pictureBox_Renamed.Height > Me.ClientSize.Height)
       RaiseEvent ZoomStatusChanged(ZoomRate, isFullPictureShown)
     End If
@@ -190,7 +185,6 @@ Friend Class FullPictureBox
     If Image.Width <= Me.ClientSize.Width AndAlso Image.Height <= Me.ClientSize.Height Then
       Return 100
     End If
-    ' Example: client 500x400 and image 2000x1000 give min(0.25, 0.4) * 100 = 25.
     Return CInt(Math.Min(CSng(Me.ClientSize.Width) / CSng(Image.Width), CSng(Me.ClientSize.Height) / CSng(Image.Height)) * 100)
   End Function
 
@@ -314,7 +308,6 @@ Friend Class FullPictureBox
 
   ''' <summary>ドラッグによって画像の表現位置を移動する。</summary>
   Private Sub pictureBox_MouseMove(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles pictureBox_Renamed.MouseMove
-    ' Only left-button drags scroll.
     If e.Button <> Windows.Forms.MouseButtons.Left Then
       Return
     End If

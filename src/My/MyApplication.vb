@@ -62,7 +62,6 @@ Partial Friend Class MyApplication
                         e.Exception.Source + pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(782) + _
                         e.Exception.TargetSite.ToString() + pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(782)
 
-        ' Append is True, so each crash adds to the log and the file keeps growing.
         My.Computer.FileSystem.WriteAllText(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(790), content, True)
 
         Dim report As New evteren.CrashReport(e.Exception)
@@ -96,7 +95,6 @@ Partial Friend Class MyApplication
 
                 ' if path already exists, then delete first.
                 If IO.File.Exists(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(818)) Then
-                    ' Any earlier screenshot is replaced, so only the latest crash is kept.
                     IO.File.Delete(pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(818))
                 End If
                 ' save Bitmap to path.
@@ -142,9 +140,6 @@ Partial Friend Class MyApplication
 
     End Sub
 
-    ''' <summary>
-    ''' A name that is already known is ignored instead of throwing.
-    ''' </summary>
     Public Sub AddKnownAssembly(ByVal name As String)
         If Not knownAssemblies.ContainsKey(name) Then
             knownAssemblies.Add(name, pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(30))
