@@ -35,10 +35,10 @@ Partial Public Class mo5
 
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
-        qFJXib29P7 = New System.ComponentModel.Container()
-        Timer1 = New Timer(qFJXib29P7) With {.Interval = 1000}
-        p1 = New Timer(qFJXib29P7) With {.Interval = 100}
-        ClockTimer = New Timer(qFJXib29P7) With {.Interval = 1000}
+        components = New System.ComponentModel.Container()
+        Timer1 = New Timer(components) With {.Interval = 1000}
+        p1 = New Timer(components) With {.Interval = 100}
+        ClockTimer = New Timer(components) With {.Interval = 1000}
         colorDlg = New ColorDialog()
         SuspendLayout()
         Text = "mo5"

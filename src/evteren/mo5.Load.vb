@@ -173,10 +173,10 @@ Partial Public Class mo5
         End Set
     End Property
 
-    ''' <summary>The marking helper, NpY5kfYQIH, as StartMarking names it.</summary>
+    ''' <summary>The marking helper, mk1, as StartMarking names it.</summary>
     Private ReadOnly Property Grader As MK
         Get
-            Return NpY5kfYQIH
+            Return mk1
         End Get
     End Property
 

@@ -7,7 +7,6 @@ Partial Public Class mo5
     ''' </summary>
     Private examStarted As Integer
     Private elapsed As Date
-    Private db As accDataClass
     Private itemColor As Color
     Private sql As String
 

@@ -4,7 +4,6 @@ Partial Public Class mo5
     Inherits System.Windows.Forms.Form
 
     Dim acc0 As accDataClass
-    Dim mk1 As MK
     Dim pageurl As String
     Dim quanping As Integer
     Dim xmlstr As String

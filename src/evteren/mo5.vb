@@ -19,8 +19,8 @@ Partial Public Class mo5
         ' finalizer.
         If disposing Then
             ' The container stays Nothing when the form has no components.
-            If Not (qFJXib29P7 Is Nothing) Then
-                qFJXib29P7.Dispose()
+            If Not (components Is Nothing) Then
+                components.Dispose()
             End If
         End If
         ' Base form cleanup must run on both paths.
@@ -30,15 +30,15 @@ Partial Public Class mo5
     '
     'Windows 窗体设计器所必需的
     '
-    Private qFJXib29P7 As System.ComponentModel.IContainer
+    Private components As System.ComponentModel.IContainer
 
 #End Region
 
     ''' <summary>
     ''' Field initializers run before the constructor body.
     ''' </summary>
-    Dim jq352YVUOi As accDataClass = New accDataClass
-    Dim NpY5kfYQIH As MK = New MK
+    Dim db As accDataClass = New accDataClass
+    Dim mk1 As MK = New MK
     Dim a3rAie5ZTt As Boolean = True
     Dim WBAAh1IiRg As Boolean = False
     Dim Y6fAjXfhan As Integer = 0
@@ -46,9 +46,8 @@ Partial Public Class mo5
 
     Public Sub New()
         InitializeComponent()
-        ' The fragments' data classes and marking helper are the form's one instance of each.
-        db = jq352YVUOi : m_db = jq352YVUOi : acc0 = jq352YVUOi
-        mk1 = NpY5kfYQIH
+        ' m_db and acc0 are further names of the form's one data class, db.
+        m_db = db : acc0 = db
     End Sub
 
 End Class
