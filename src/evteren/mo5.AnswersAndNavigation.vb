@@ -142,7 +142,7 @@ Partial Public Class mo5
                 GroupBox3.Enabled = False
                 GroupBox4.Visible = True
                 shanchurejian()
-                EhroCf7QoDY().Enabled = True
+                p1.Enabled = True
             End If
         Else
             GroupBox1.Enabled = False
@@ -150,7 +150,7 @@ Partial Public Class mo5
             GroupBox3.Enabled = False
             GroupBox4.Visible = True
             shanchurejian()
-            EhroCf7QoDY().Enabled = True
+            p1.Enabled = True
         End If
         MarkInfo.MarkTimes += 1
         db.add(clsDll.GetSqlMo5(11))

@@ -68,21 +68,6 @@ Partial Public Class mo5
         End Try
     End Sub
 
-    ''' <summary>The auto-next timer, started after an answer when CheckBox1 is checked.</summary>
-    Private Function JZco0MlyJpF() As Timer
-        Return Timer1
-    End Function
-
-    ''' <summary>The same auto-next timer, as Button22_Click and its tick Label13_Click name it.</summary>
-    Private Function FastBrowser5() As Timer
-        Return Timer1
-    End Function
-
-    ''' <summary>The hand-in timer: its tick runs StartMarking.</summary>
-    Private Function EhroCf7QoDY() As Timer
-        Return p1
-    End Function
-
     ''' <summary>Removes the exam forms' hot keys (1 previous, 2 next question; Panel8 shows them) from this window before marking.</summary>
     Private Sub shanchurejian()
         ShareApi.UnregisterHotKey(Handle, 1)

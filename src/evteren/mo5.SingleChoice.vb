@@ -85,10 +85,10 @@ Partial Public Class mo5
                 ' question already counted.
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
-                ' When CheckBox1 is checked, the object from JZco0MlyJpF is enabled instead of
+                ' When CheckBox1 is checked, the auto-next timer Timer1 is enabled instead of
                 ' showing the answer. Otherwise daan runs only when 显示答案 is 1.
                 If Me.CheckBox1.Checked Then
-                    Me.JZco0MlyJpF().Enabled = True
+                    Me.Timer1.Enabled = True
                 Else
                     If 显示答案 = 1 Then daan()
                 End If
@@ -132,7 +132,7 @@ Partial Public Class mo5
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
                 If Me.CheckBox1.Checked Then
-                    Me.JZco0MlyJpF().Enabled = True
+                    Me.Timer1.Enabled = True
                 Else
                     If 显示答案 = 1 Then daan()
                 End If
@@ -177,7 +177,7 @@ Partial Public Class mo5
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
                 If Me.CheckBox1.Checked Then
-                    Me.JZco0MlyJpF().Enabled = True
+                    Me.Timer1.Enabled = True
                 Else
                     If 显示答案 = 1 Then daan()
                 End If
@@ -221,7 +221,7 @@ Partial Public Class mo5
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
                 If Me.CheckBox1.Checked Then
-                    Me.JZco0MlyJpF().Enabled = True
+                    Me.Timer1.Enabled = True
                 Else
                     If 显示答案 = 1 Then daan()
                 End If
@@ -265,7 +265,7 @@ Partial Public Class mo5
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
                 If Me.CheckBox1.Checked Then
-                    Me.JZco0MlyJpF().Enabled = True
+                    Me.Timer1.Enabled = True
                 Else
                     If 显示答案 = 1 Then daan()
                 End If
@@ -309,7 +309,7 @@ Partial Public Class mo5
                 sql = String.Format(clsDll.GetSqlMo5(8), answer, result, ids.Text)
                 db.add(sql)
                 If Me.CheckBox1.Checked Then
-                    Me.JZco0MlyJpF().Enabled = True
+                    Me.Timer1.Enabled = True
                 Else
                     If 显示答案 = 1 Then daan()
                 End If

@@ -40,7 +40,7 @@ Partial Public Class mo5
         Button22.BackgroundImage = My.Resources.dui0
         Button23.BackgroundImage = My.Resources.dui1
         If CheckBox1.Checked=True Then
-            FastBrowser5().Enabled=True
+            Timer1.Enabled=True
         End If
     End Sub
 
@@ -155,7 +155,7 @@ Partial Public Class mo5
     End Sub
 
     Private Sub Label13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        FastBrowser5().Enabled=False
+        Timer1.Enabled=False
         Button7_Click(Nothing, Nothing)
     End Sub
 
