@@ -7,7 +7,7 @@ Partial Public Class mo5
 
 #Region "事件"
 
-    Private Sub sc1(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox13.Click
+    Private Sub PictureBox13_Click(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox13.Click
         If zcm <> 0 Then
             If Label21.Text = 2 Then
                 sTime = String.Format(clsDll.GetSqlMo5(7), ids.Text)
@@ -48,7 +48,7 @@ Partial Public Class mo5
     End Sub
 
 
-    Private Sub sc2(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox14.Click
+    Private Sub PictureBox14_Click(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox14.Click
         If zcm <> 0 Then
             If Label21.Text = 2 Then
                 sTime = String.Format(clsDll.GetSqlMo5(7), ids.Text)

@@ -150,12 +150,12 @@ Partial Public Class mo5
         GroupBox9.BringToFront()
 
         AddHandler ClockTimer.Tick, AddressOf ClockTimer_Tick
-        AddHandler Timer1.Tick, AddressOf Label13_Click
+        AddHandler Timer1.Tick, AddressOf Timer1_Tick
         AddHandler p1.Tick, AddressOf StartMarking
         AddHandler Button8.Click, AddressOf Button8_Click
         AddHandler Button12.Click, AddressOf Button12_Click
         AddHandler Button22.Click, AddressOf Button22_Click
-        AddHandler Button11.Click, AddressOf Button5_Click
+        AddHandler Button11.Click, AddressOf Button11_Click
         AddHandler Button14.Click, AddressOf Button14_Click
         AddHandler Button16.Click, AddressOf Button16_Click
         AddHandler Button2.Click, AddressOf Button2_Click

@@ -8,7 +8,7 @@ Partial Public Class mo5
     ''' Handles the PictureBox7 choice. It acts only after chk1 is set and only when Label21 holds
     ''' 3. Label21's text is compared as a number.
     ''' </summary>
-    Private Sub dx1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox7.Click
+    Private Sub PictureBox7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox7.Click
         If chk1 = 0 Then Return
         If Label21.Text = 3 Then
             ' Takes ids.Text as the question number. Nothing is written unless exactly one row
@@ -60,10 +60,10 @@ Partial Public Class mo5
     End Sub
 
     ''' <summary>
-    ''' Same flow as dx1_Click for PictureBox8, also gated on Label21 being 3. The pictures swap
-    ''' and the choice is written as "1" padded with zeros, where dx1_Click writes only zeros.
+    ''' Same flow as PictureBox7_Click for PictureBox8, also gated on Label21 being 3. The pictures swap
+    ''' and the choice is written as "1" padded with zeros, where PictureBox7_Click writes only zeros.
     ''' </summary>
-    Private Sub dx2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox8.Click
+    Private Sub PictureBox8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox8.Click
         If chk1 = 0 Then Exit Sub
         If Label21.Text = 3 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
@@ -104,7 +104,7 @@ Partial Public Class mo5
     ''' Handles the first of four multi-select choices, shown only when Label21 holds 2. dx1 to dx6
     ''' each hold "1" or "0" for one option.
     ''' </summary>
-    Private Sub dx3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox9.Click
+    Private Sub PictureBox9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox9.Click
         If chk1 = 0 Then Exit Sub
         If Label21.Text = 2 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
@@ -148,9 +148,9 @@ Partial Public Class mo5
         End If
     End Sub
     ''' <summary>
-    ''' Same flow as dx3_Click, for PictureBox10 and flag dx2.
+    ''' Same flow as PictureBox9_Click, for PictureBox10 and flag dx2.
     ''' </summary>
-    Private Sub dx4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox10.Click
+    Private Sub PictureBox10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox10.Click
         If chk1 = 0 Then Exit Sub
         If Label21.Text = 2 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
@@ -188,9 +188,9 @@ Partial Public Class mo5
         End If
     End Sub
     ''' <summary>
-    ''' Same flow as dx3_Click, for PictureBox11 and flag dx3.
+    ''' Same flow as PictureBox9_Click, for PictureBox11 and flag dx3.
     ''' </summary>
-    Private Sub dx5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox11.Click
+    Private Sub PictureBox11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox11.Click
         If chk1 = 0 Then Exit Sub
         If Label21.Text = 2 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
@@ -229,9 +229,9 @@ Partial Public Class mo5
         End If
     End Sub
     ''' <summary>
-    ''' Same flow as dx3_Click, for PictureBox12 and flag dx4.
+    ''' Same flow as PictureBox9_Click, for PictureBox12 and flag dx4.
     ''' </summary>
-    Private Sub dx6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox12.Click
+    Private Sub PictureBox12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox12.Click
         If chk1 = 0 Then Exit Sub
         If Label21.Text = 2 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)

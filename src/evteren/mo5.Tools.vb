@@ -109,7 +109,7 @@ Partial Public Class mo5
         GroupBox10.Visible = False
     End Sub
 
-    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If quanping = 0 Then
             quanping = 1
             Button10.Visible = False
@@ -154,7 +154,7 @@ Partial Public Class mo5
         Panel8.Visible = False
     End Sub
 
-    Private Sub Label13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Timer1.Enabled=False
         Button7_Click(Nothing, Nothing)
     End Sub
