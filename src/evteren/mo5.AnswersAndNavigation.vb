@@ -32,13 +32,13 @@ Partial Public Class mo5
                     If dsCardList(0)(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                         Label5.Text += 1
                         ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                        itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     If sTempp = "".PadRight(sTem, "0") Then
                         results = "0"
                         Label5.Text -= 1
                         ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
-                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                        itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     sTime = String.Format(clsDll.GetSqlMo5(8), sTempp, results, ids.Text)
                     db.add(sTime)
@@ -73,14 +73,14 @@ Partial Public Class mo5
                     If dsCardList(0)(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                         Label5.Text += 1
                         ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                        itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     If sTempp = "".PadRight(sTem, "0") Then
                         results = "0"
 
                         Label5.Text -= 1
                         ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
-                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                        itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     sTime = String.Format(clsDll.GetSqlMo5(8), sTempp, results, ids.Text)
                     db.add(sTime)
@@ -108,7 +108,7 @@ Partial Public Class mo5
             If Label21.Text = 4 Then
                 Label5.Text += 1
                 ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 sTime = String.Format(clsDll.GetSqlMo5(9), TextBox3.Text.Replace(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4658), "").Replace("'", "''"), ids.Text)
                 db.add(sTime)
                 If MarkInfo.ShowAnswerMode = 1 Then

@@ -47,11 +47,11 @@ Partial Public Class mo5
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
                 ' With CheckBox1 on, Timer1 takes over what happens next. Otherwise the answer is
-                ' shown only when g_Is_KS is 1.
+                ' shown only when 显示答案 is 1.
                 If CheckBox1.Checked Then
                     Timer1.Enabled = True
                 Else
-                    If g_Is_KS = 1 Then
+                    If 显示答案 = 1 Then
                         daan()
                     End If
                 End If
@@ -92,7 +92,7 @@ Partial Public Class mo5
                 If CheckBox1.Checked Then
                     Timer1.Enabled = True
                 Else
-                    If g_Is_KS = 1 Then
+                    If 显示答案 = 1 Then
                         daan()
                     End If
                 End If

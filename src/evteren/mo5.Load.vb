@@ -92,26 +92,14 @@ Partial Public Class mo5
         End Get
     End Property
 
-    ''' <summary>"Show the answer at once", one setting under the names the fragments give it.</summary>
+    ''' <summary>"Show the answer at once": ExamConfig's setting.</summary>
     Private ReadOnly Property 显示答案 As Integer
         Get
             Return ExamConfig.InstantFeedback
         End Get
     End Property
 
-    Private ReadOnly Property g_Is_KS As Integer
-        Get
-            Return ExamConfig.InstantFeedback
-        End Get
-    End Property
-
-    Private ReadOnly Property tsDWEnd As Integer
-        Get
-            Return ExamConfig.InstantFeedback
-        End Get
-    End Property
-
-    ''' <summary>The "answers allowed" flag, examStarted, under the names mo5.3 and mo5.4 give it.</summary>
+    ''' <summary>The "answers allowed" flag, examStarted, under the names the option handlers give it.</summary>
     Private Property chk1 As Integer
         Get
             Return examStarted
@@ -130,17 +118,8 @@ Partial Public Class mo5
         End Set
     End Property
 
-    ''' <summary>The colour of the answered row, itemColor, under the names the other fragments give it.</summary>
+    ''' <summary>The colour of the answered row, itemColor, under the names the answer handlers give it.</summary>
     Private Property colors As Color
-        Get
-            Return itemColor
-        End Get
-        Set(ByVal value As Color)
-            itemColor = value
-        End Set
-    End Property
-
-    Private Property 白 As Color
         Get
             Return itemColor
         End Get

@@ -78,7 +78,6 @@ Partial Public Class mo5
         Dim fenspd As Decimal = 0
         Dim fen3 As Decimal = 0
         Dim yjzf As Decimal = 0
-        Dim zbas As Integer = DSdat.Count
         Dim gggg As Integer
         ProgressBar1.Minimum = 0
         If DSdat.Count > 0 Then

@@ -275,7 +275,7 @@ Partial Public Class mo5
                 Dim score As decimal = mk1.panti(dv(0)("namespace").ToString, aniwser, dv(0)("nandu"), dv(0)("voteid"))
                 sql501 = String.Format(clsDll.GetSqlMo5(43), aniwser.Replace("'", "''"), score, tiid.Text)
                 acc0.add(sql501)
-                If tsDWEnd = 1 Then
+                If 显示答案 = 1 Then
                     daan()
                 Else
                     Button7_Click(Nothing, Nothing)
