@@ -7,7 +7,7 @@ Partial Public Class mo5
 
 #Region "事件"
 
-    Private Sub sc1(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox13.Click
+    Private Sub PictureBox13_Click(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox13.Click
         If zcm <> 0 Then
             If Label21.Text = 2 Then
                 sTime = String.Format(clsDll.GetSqlMo5(7), ids.Text)
@@ -32,13 +32,13 @@ Partial Public Class mo5
                     If dsCardList(0)(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                         Label5.Text += 1
                         ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                        itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     If sTempp = "".PadRight(sTem, "0") Then
                         results = "0"
                         Label5.Text -= 1
                         ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
-                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                        itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     sTime = String.Format(clsDll.GetSqlMo5(8), sTempp, results, ids.Text)
                     db.add(sTime)
@@ -48,7 +48,7 @@ Partial Public Class mo5
     End Sub
 
 
-    Private Sub sc2(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox14.Click
+    Private Sub PictureBox14_Click(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox14.Click
         If zcm <> 0 Then
             If Label21.Text = 2 Then
                 sTime = String.Format(clsDll.GetSqlMo5(7), ids.Text)
@@ -73,14 +73,14 @@ Partial Public Class mo5
                     If dsCardList(0)(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(65784)) = 0 Then
                         Label5.Text += 1
                         ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                        itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     If sTempp = "".PadRight(sTem, "0") Then
                         results = "0"
 
                         Label5.Text -= 1
                         ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
-                        白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                        itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                     End If
                     sTime = String.Format(clsDll.GetSqlMo5(8), sTempp, results, ids.Text)
                     db.add(sTime)
@@ -108,7 +108,7 @@ Partial Public Class mo5
             If Label21.Text = 4 Then
                 Label5.Text += 1
                 ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                白 = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 sTime = String.Format(clsDll.GetSqlMo5(9), TextBox3.Text.Replace(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4658), "").Replace("'", "''"), ids.Text)
                 db.add(sTime)
                 If MarkInfo.ShowAnswerMode = 1 Then
@@ -142,7 +142,7 @@ Partial Public Class mo5
                 GroupBox3.Enabled = False
                 GroupBox4.Visible = True
                 shanchurejian()
-                EhroCf7QoDY().Enabled = True
+                p1.Enabled = True
             End If
         Else
             GroupBox1.Enabled = False
@@ -150,7 +150,7 @@ Partial Public Class mo5
             GroupBox3.Enabled = False
             GroupBox4.Visible = True
             shanchurejian()
-            EhroCf7QoDY().Enabled = True
+            p1.Enabled = True
         End If
         MarkInfo.MarkTimes += 1
         db.add(clsDll.GetSqlMo5(11))

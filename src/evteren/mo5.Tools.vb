@@ -4,7 +4,6 @@ Partial Public Class mo5
     Inherits System.Windows.Forms.Form
 
     Dim acc0 As accDataClass
-    Dim mk1 As MK
     Dim pageurl As String
     Dim quanping As Integer
     Dim xmlstr As String
@@ -41,7 +40,7 @@ Partial Public Class mo5
         Button22.BackgroundImage = My.Resources.dui0
         Button23.BackgroundImage = My.Resources.dui1
         If CheckBox1.Checked=True Then
-            FastBrowser5().Enabled=True
+            Timer1.Enabled=True
         End If
     End Sub
 
@@ -110,7 +109,7 @@ Partial Public Class mo5
         GroupBox10.Visible = False
     End Sub
 
-    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If quanping = 0 Then
             quanping = 1
             Button10.Visible = False
@@ -155,8 +154,8 @@ Partial Public Class mo5
         Panel8.Visible = False
     End Sub
 
-    Private Sub Label13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        FastBrowser5().Enabled=False
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Timer1.Enabled=False
         Button7_Click(Nothing, Nothing)
     End Sub
 
@@ -276,7 +275,7 @@ Partial Public Class mo5
                 Dim score As decimal = mk1.panti(dv(0)("namespace").ToString, aniwser, dv(0)("nandu"), dv(0)("voteid"))
                 sql501 = String.Format(clsDll.GetSqlMo5(43), aniwser.Replace("'", "''"), score, tiid.Text)
                 acc0.add(sql501)
-                If tsDWEnd = 1 Then
+                If 显示答案 = 1 Then
                     daan()
                 Else
                     Button7_Click(Nothing, Nothing)

@@ -68,21 +68,6 @@ Partial Public Class mo5
         End Try
     End Sub
 
-    ''' <summary>The auto-next timer, started after an answer when CheckBox1 is checked.</summary>
-    Private Function JZco0MlyJpF() As Timer
-        Return Timer1
-    End Function
-
-    ''' <summary>The same auto-next timer, as Button22_Click and its tick Label13_Click name it.</summary>
-    Private Function FastBrowser5() As Timer
-        Return Timer1
-    End Function
-
-    ''' <summary>The hand-in timer: its tick runs StartMarking.</summary>
-    Private Function EhroCf7QoDY() As Timer
-        Return p1
-    End Function
-
     ''' <summary>Removes the exam forms' hot keys (1 previous, 2 next question; Panel8 shows them) from this window before marking.</summary>
     Private Sub shanchurejian()
         ShareApi.UnregisterHotKey(Handle, 1)
@@ -107,26 +92,14 @@ Partial Public Class mo5
         End Get
     End Property
 
-    ''' <summary>"Show the answer at once", one setting under the names the fragments give it.</summary>
+    ''' <summary>"Show the answer at once": ExamConfig's setting.</summary>
     Private ReadOnly Property 显示答案 As Integer
         Get
             Return ExamConfig.InstantFeedback
         End Get
     End Property
 
-    Private ReadOnly Property g_Is_KS As Integer
-        Get
-            Return ExamConfig.InstantFeedback
-        End Get
-    End Property
-
-    Private ReadOnly Property tsDWEnd As Integer
-        Get
-            Return ExamConfig.InstantFeedback
-        End Get
-    End Property
-
-    ''' <summary>The "answers allowed" flag, examStarted, under the names mo5.3 and mo5.4 give it.</summary>
+    ''' <summary>The "answers allowed" flag, examStarted, under the names the option handlers give it.</summary>
     Private Property chk1 As Integer
         Get
             Return examStarted
@@ -145,17 +118,8 @@ Partial Public Class mo5
         End Set
     End Property
 
-    ''' <summary>The colour of the answered row, itemColor, under the names the other fragments give it.</summary>
+    ''' <summary>The colour of the answered row, itemColor, under the names the answer handlers give it.</summary>
     Private Property colors As Color
-        Get
-            Return itemColor
-        End Get
-        Set(ByVal value As Color)
-            itemColor = value
-        End Set
-    End Property
-
-    Private Property 白 As Color
         Get
             Return itemColor
         End Get
@@ -173,10 +137,10 @@ Partial Public Class mo5
         End Set
     End Property
 
-    ''' <summary>The marking helper, NpY5kfYQIH, as StartMarking names it.</summary>
+    ''' <summary>The marking helper, mk1, as StartMarking names it.</summary>
     Private ReadOnly Property Grader As MK
         Get
-            Return NpY5kfYQIH
+            Return mk1
         End Get
     End Property
 
