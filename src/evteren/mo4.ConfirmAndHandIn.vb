@@ -24,7 +24,6 @@ Partial Public Class mo4
     Dim kg As Boolean
     Dim images As Dictionary(Of String, System.Drawing.Image)
 
-    Dim lbl8Value As String
     Dim dic As Dictionary(Of Integer, Byte)
 
     Private Sub PictureBox13_Click(ByVal b As Object, ByVal C As EventArgs) Handles PictureBox13.Click
@@ -33,8 +32,8 @@ Partial Public Class mo4
 
             If dan = 0 Then Exit Sub
             If Label21.Text = 2 Then
-                lbl8Value = String.Format(clsDll.GetSqlMo4(19), ids.Text)
-                Dim dataView As System.Data.DataView = New System.Data.DataView(acc.DsData(lbl8Value))
+                sqlText = String.Format(clsDll.GetSqlMo4(19), ids.Text)
+                Dim dataView As System.Data.DataView = New System.Data.DataView(acc.DsData(sqlText))
                 If dataView.Count = 1 Then
                     If dx5.Text = clsDll.u3Str(4404) Then
                         PictureBox13.Image = images(clsDll.u3Str(104708))
@@ -79,9 +78,9 @@ Partial Public Class mo4
 
             If dan = 0 Then Exit Sub
             If Label21.Text = 2 Then
-                lbl8Value = String.Format(clsDll.GetSqlMo4(19), ids.Text)
+                sqlText = String.Format(clsDll.GetSqlMo4(19), ids.Text)
 
-                Dim dataView As System.Data.DataView = New System.Data.DataView(acc.DsData(lbl8Value))
+                Dim dataView As System.Data.DataView = New System.Data.DataView(acc.DsData(sqlText))
                 If dataView.Count = 1 Then
                     If dx6.Text = clsDll.u3Str(4404) Then
                         PictureBox14.Image = images(clsDll.u3Str(2860))
@@ -182,8 +181,8 @@ Partial Public Class mo4
                 ListView1.Items(CInt(ids.Text) - 1).BackColor = System.Drawing.Color.Gold
                 ccColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
 
-                lbl8Value = String.Format(clsDll.GetSqlMo4(20), TextBox3.Text.Replace(clsDll.u3Str(4658), "").Replace("'", "''"), ids.Text)
-                acc.add(lbl8Value)
+                sqlText = String.Format(clsDll.GetSqlMo4(20), TextBox3.Text.Replace(clsDll.u3Str(4658), "").Replace("'", "''"), ids.Text)
+                acc.add(sqlText)
                 Me.ListView1.Items(CInt(ids.Text) - 1).Tag = 1
                 If markByRow = 1 Then
                     daan()
@@ -192,8 +191,8 @@ Partial Public Class mo4
                 End If
             End If
         Else
-            lbl8Value = String.Format(clsDll.GetSqlMo4(21), tiid.Text)
-            Dim dataView As System.Data.DataView = New System.Data.DataView(acc.DsData(lbl8Value))
+            sqlText = String.Format(clsDll.GetSqlMo4(21), tiid.Text)
+            Dim dataView As System.Data.DataView = New System.Data.DataView(acc.DsData(sqlText))
             If dataView.Count = 1 Then
                 If dataView(0)(clsDll.u3Str(35012)).ToString <> "" Then
                     TextBox1.Text = TextBox3.Text & clsDll.u3Str(100998) & dataView(0)(clsDll.u3Str(35012))

@@ -8,7 +8,7 @@ Partial Public Class mo5
 #Region "事件"
 
     Private Sub PictureBox13_Click(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox13.Click
-        If zcm <> 0 Then
+        If examStarted <> 0 Then
             If Label21.Text = 2 Then
                 sTime = String.Format(clsDll.GetSqlMo5(7), ids.Text)
                 Dim dsCardList As New DataView(db.DsData(sTime))
@@ -49,7 +49,7 @@ Partial Public Class mo5
 
 
     Private Sub PictureBox14_Click(ByVal b As System.Object, ByVal c As System.EventArgs) Handles PictureBox14.Click
-        If zcm <> 0 Then
+        If examStarted <> 0 Then
             If Label21.Text = 2 Then
                 sTime = String.Format(clsDll.GetSqlMo5(7), ids.Text)
                 Dim dsCardList As New DataView(db.DsData(sTime))

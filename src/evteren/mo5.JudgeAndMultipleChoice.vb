@@ -5,11 +5,11 @@ Partial Public Class mo5
     Dim m_db As accDataClass
 
     ''' <summary>
-    ''' Handles the PictureBox7 choice. It acts only after chk1 is set and only when Label21 holds
+    ''' Handles the PictureBox7 choice. It acts only after examStarted is set and only when Label21 holds
     ''' 3. Label21's text is compared as a number.
     ''' </summary>
     Private Sub PictureBox7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox7.Click
-        If chk1 = 0 Then Return
+        If examStarted = 0 Then Return
         If Label21.Text = 3 Then
             ' Takes ids.Text as the question number. Nothing is written unless exactly one row
             ' comes back, so a missing or duplicated question is ignored.
@@ -40,7 +40,7 @@ Partial Public Class mo5
                     Label5.Text += 1
                     ' ids is 1-based and ListView items are 0-based, hence the minus one.
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 ' The update is written after the status check, so the check sees the question's
                 ' earlier state.
@@ -64,7 +64,7 @@ Partial Public Class mo5
     ''' and the choice is written as "1" padded with zeros, where PictureBox7_Click writes only zeros.
     ''' </summary>
     Private Sub PictureBox8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox8.Click
-        If chk1 = 0 Then Exit Sub
+        If examStarted = 0 Then Exit Sub
         If Label21.Text = 3 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
@@ -85,7 +85,7 @@ Partial Public Class mo5
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
@@ -105,7 +105,7 @@ Partial Public Class mo5
     ''' each hold "1" or "0" for one option.
     ''' </summary>
     Private Sub PictureBox9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox9.Click
-        If chk1 = 0 Then Exit Sub
+        If examStarted = 0 Then Exit Sub
         If Label21.Text = 2 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
@@ -131,7 +131,7 @@ Partial Public Class mo5
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
 
                 ' Runs after the Gold block. For a selection of all zeros, the row ends LightCyan,
@@ -140,7 +140,7 @@ Partial Public Class mo5
                     t2 = "0"
                     Label5.Text -= 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
@@ -151,7 +151,7 @@ Partial Public Class mo5
     ''' Same flow as PictureBox9_Click, for PictureBox10 and flag dx2.
     ''' </summary>
     Private Sub PictureBox10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox10.Click
-        If chk1 = 0 Then Exit Sub
+        If examStarted = 0 Then Exit Sub
         If Label21.Text = 2 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
@@ -174,13 +174,13 @@ Partial Public Class mo5
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 If t1 = "".PadRight(t1Len, "0"c) Then
                     t2 = "0"
                     Label5.Text -= 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
@@ -191,7 +191,7 @@ Partial Public Class mo5
     ''' Same flow as PictureBox9_Click, for PictureBox11 and flag dx3.
     ''' </summary>
     Private Sub PictureBox11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox11.Click
-        If chk1 = 0 Then Exit Sub
+        If examStarted = 0 Then Exit Sub
         If Label21.Text = 2 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
@@ -215,13 +215,13 @@ Partial Public Class mo5
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 If t1 = "".PadRight(t1Len, "0"c) Then
                     t2 = "0"
                     Label5.Text -= 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)
@@ -232,7 +232,7 @@ Partial Public Class mo5
     ''' Same flow as PictureBox9_Click, for PictureBox12 and flag dx4.
     ''' </summary>
     Private Sub PictureBox12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox12.Click
-        If chk1 = 0 Then Exit Sub
+        If examStarted = 0 Then Exit Sub
         If Label21.Text = 2 Then
             sql = String.Format(clsDll.GetSqlMo5(7), ids.Text)
             Dim oDt As DataView = New DataView(m_db.DsData(sql))
@@ -255,13 +255,13 @@ Partial Public Class mo5
                 If oDt(0)(mDefine.g_db_OK_Mistake) = 0 Then
                     Label5.Text += 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 If t1 = "".PadRight(t1Len, "0"c) Then
                     t2 = "0"
                     Label5.Text -= 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.LightCyan
-                    colors = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 sql = String.Format(clsDll.GetSqlMo5(8), t1, t2, ids.Text)
                 m_db.add(sql)

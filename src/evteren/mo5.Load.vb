@@ -99,50 +99,5 @@ Partial Public Class mo5
         End Get
     End Property
 
-    ''' <summary>The "answers allowed" flag, examStarted, under the names the option handlers give it.</summary>
-    Private Property chk1 As Integer
-        Get
-            Return examStarted
-        End Get
-        Set(ByVal value As Integer)
-            examStarted = value
-        End Set
-    End Property
-
-    Private Property zcm As Integer
-        Get
-            Return examStarted
-        End Get
-        Set(ByVal value As Integer)
-            examStarted = value
-        End Set
-    End Property
-
-    ''' <summary>The colour of the answered row, itemColor, under the names the answer handlers give it.</summary>
-    Private Property colors As Color
-        Get
-            Return itemColor
-        End Get
-        Set(ByVal value As Color)
-            itemColor = value
-        End Set
-    End Property
-
-    Private Property tsOtherRowColor As Color
-        Get
-            Return itemColor
-        End Get
-        Set(ByVal value As Color)
-            itemColor = value
-        End Set
-    End Property
-
-    ''' <summary>The marking helper, mk1, as StartMarking names it.</summary>
-    Private ReadOnly Property Grader As MK
-        Get
-            Return mk1
-        End Get
-    End Property
-
 End Class
 End Namespace

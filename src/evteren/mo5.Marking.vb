@@ -153,7 +153,7 @@ Partial Public Class mo5
                     If (DSdat(ti)("par_kind") = 5) Then qk = 4
                     If (DSdat(ti)("par_kind") = 2 And MarkInfo.MultiScoreMode = 1) Then qk = 6
 
-                    zrs = Grader.panti(DSdat(ti)("par_content"), DSdat(ti)("par_daanstu"), DSdat(ti)("par_total"), qk)
+                    zrs = mk1.panti(DSdat(ti)("par_content"), DSdat(ti)("par_daanstu"), DSdat(ti)("par_total"), qk)
                     DSdat(ti)("df_rights") = zrs
                     ' Only a full-mark result counts as right. Partial credit goes down the wrong
                     ' branch but still adds its points. For example, an item worth 2 that scores 1

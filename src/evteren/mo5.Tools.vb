@@ -266,7 +266,7 @@ Partial Public Class mo5
                 If dv(0)("pos") = 0 Then
                     Label5.text += 1
                     ListView1.Items(CInt(ids.Text) - 1).BackColor = Color.Gold
-                    tsOtherRowColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
+                    itemColor = ListView1.Items(CInt(ids.Text) - 1).BackColor
                 End If
                 Dim aniwser As String = ""
                 For i = 0 To WebBrowser1.Document.GetElementsByTagName("doc").Count - 1

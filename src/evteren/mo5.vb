@@ -39,10 +39,6 @@ Partial Public Class mo5
     ''' </summary>
     Dim db As accDataClass = New accDataClass
     Dim mk1 As MK = New MK
-    Dim a3rAie5ZTt As Boolean = True
-    Dim WBAAh1IiRg As Boolean = False
-    Dim Y6fAjXfhan As Integer = 0
-    Dim tJZAE1yWpV As String = ""
 
     Public Sub New()
         InitializeComponent()
