@@ -358,12 +358,12 @@ ALW1:
                         Else
                             ListView2.Items.Add(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(58716) + mydss1.Item(i15).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3922)).ToString, nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(57114))
                         End If
-                        ListView2.Items(xx).SubItems.Add(CType(mydss1.Item(i15), DataRowView).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)))
-                        ListView2.Items(xx).SubItems.Add(CType(mydss1.Item(i15), DataRowView).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)))
+                        ListView2.Items(xx).SubItems.Add(mydss1.Item(i15).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)))
+                        ListView2.Items(xx).SubItems.Add(mydss1.Item(i15).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)))
                         ListView2.Items(xx).SubItems.Add(CInt(mydss1.Item(i15).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(81756)) / mydss1.Item(i15).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)) * 100) & nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(7478))
                         xx = xx + 1
 
-                        mydss2.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(58730) & CType(mydss1.Item(i15), DataRowView).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3834)).ToString
+                        mydss2.RowFilter = nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(58730) & mydss1.Item(i15).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(3834)).ToString
                         For i16 As Integer = 0 To mydss2.Count - 1
                             If mydss2.Item(i16).Item(nXSohqdR04NOO0Kdu9.pwPXs6CEcSQAeFMSmG.kDOwuoFEqS5(4468)) > 0 Then
                                 ' A section's prefix depends on whether its chapter is the last by
