@@ -2,7 +2,7 @@ Imports System.ComponentModel
 
 Namespace evteren
 ''' <summary>
-''' The sign-in window, the program's main form. Signing in (only a name is
+''' The sign-in window, the program's main form. Signing in (a plain stand-in check: a name is
 ''' needed) sets the session values and opens the main window; this window then hides. It also
 ''' holds the session's background work: results reported to the platform (yc, ksfs) and the
 ''' catalogue opened from the main window (BackgroundWorker2).
